@@ -14,7 +14,9 @@ Public NotInheritable Class Simple3Des
     Public WorkingPath As String = "C:\ProgramData\AppData\Local\Systems\Apps\Security\lic\"
     Public RootPath As String
     Public WorkingFile As String
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
     Public Function VerifyLics() As Long
         Dim LicenseDate, InstallationDate, DateOfExpiry As Date
