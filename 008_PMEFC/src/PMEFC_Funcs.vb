@@ -2,7 +2,9 @@ Imports DBCOMMOCXLibFC7
 
 Public Class PMEFC_Funcs
 
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        Threading.Thread.Sleep(dwMilliseconds)
+    End Sub
 
     Public bConn As Boolean = False ' Was the Connection Successful
     Public DbCommOcxFC7 As DBCOMMOCXLibFC7.DbCommOcxFC7
