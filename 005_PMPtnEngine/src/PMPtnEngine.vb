@@ -88,12 +88,12 @@ Public Class PMPtnEngine
 
         ' is {App Var} valid?
         If flg <> 100100 Then                    ' Has to protect a folder which contains lic_new.txt from deleting
-            ' Nothing is written to the message file on this path, so these lines stay in msgStr
-            ' until a later tick writes it.
             msgStr = msgStr & "Error: License is not valid !! reference no. " & flg & vbCrLf
             For L = 0 To NumUnits - 1
                 Units(L).WBDBSts = 2
             Next
+            PMDll.WriteMsgFile(MsgFileName, msgStr)
+            msgStr = vbCrLf
             Timer1.Start()
             Return
         Else
@@ -106,14 +106,14 @@ Public Class PMPtnEngine
             ' BaseDirectory ends with "\", so the last array element is empty. For example,
             ' "C:\A\B\bin\" gives {"C:","A","B","bin",""}, i = 2 and RootPath = "C:\A\B\", one
             ' folder above the executable.
-            ParentPathAry = Split(ParentPath, "\")
+            ParentPathAry = Split(ParentPath, IO.Path.DirectorySeparatorChar)
             RootPath = ""
             i = UBound(ParentPathAry) - 2
             RootPath = ParentPathAry(0)
             For a = 1 To i
-                RootPath = RootPath & "\" & ParentPathAry(a)
+                RootPath = RootPath & IO.Path.DirectorySeparatorChar & ParentPathAry(a)
             Next
-            RootPath = RootPath & "\"
+            RootPath = RootPath & IO.Path.DirectorySeparatorChar
 
             msgStr = msgStr & "RootPath= " & RootPath & vbCrLf
 
@@ -190,9 +190,6 @@ Public Class PMPtnEngine
             If Not CreateWritebufferFile() Then
                 msgStr = msgStr & "Error: Data output process failed. " & vbCrLf
             Else
-                'As the essential data from readbuffer.xml has been loaded already into DB tables,  it is a good time to purge readbuffer.xml file.
-                My.Computer.FileSystem.DeleteFile(readBufferFileName)
-
                 msgStr = msgStr & "Data output process comleted. " & vbCrLf
             End If
         End If
@@ -237,7 +234,7 @@ L1:
         EventLog1.Source = "PMPtnEngine"
         EventLog1.Log = "PMPtnEngineLog"
 
-        ParentPath = AppDomain.CurrentDomain.BaseDirectory
+        ParentPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         ' The constructor runs once, so the base directory is prefixed only once.
         MsgFileName = ParentPath & MsgFileName
         CfgFileName = ParentPath & CfgFileName

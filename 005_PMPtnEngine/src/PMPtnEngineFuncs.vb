@@ -247,12 +247,12 @@ Public CfgFileName As String = "PMPtnEngine.cfg"    'CFG file name
                 tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagWBCommSts
                 tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagWBDBSts
                 '全局标签赋值
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagOfflineNumGlb
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagPreAlertNumGlb
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagAlmNumGlb
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagNormalNumGlb
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagRiskLeveGlb
-                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(Mdls(i).UnitNo - 1).TagRiskPerctGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagOfflineNumGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagPreAlertNumGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagAlmNumGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagNormalNumGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagRiskLeveGlb
+                tagList4WriteBufferEachcycle(0) = tagList4WriteBufferEachcycle(0) & "," & Units(i).TagRiskPerctGlb
             Next i
 
 
@@ -305,8 +305,8 @@ Public CfgFileName As String = "PMPtnEngine.cfg"    'CFG file name
                 tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(i).TagTotalNum
                 tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(i).TagTotInputNum
                 '全局标签赋值
-                tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(Mdls(i).UnitNo - 1).TagTotalInputNumGlb
-                tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(Mdls(i).UnitNo - 1).TagTotalAppNumGlb
+                tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(i).TagTotalInputNumGlb
+                tagList4WriteBufferOnce(0) = tagList4WriteBufferOnce(0) & "," & Units(i).TagTotalAppNumGlb
             Next i
 
             For j As Integer = 0 To NumApp - 1
@@ -375,12 +375,12 @@ Public CfgFileName As String = "PMPtnEngine.cfg"    'CFG file name
                     valList4Write = valList4Write & "," & Units(i).WBDBSts.ToString("f5")
 
                     '全局标签赋值
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).OfflineNumGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).PreAlertNumGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).AlmNumGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).NormalNumGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).RiskLevelGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).RiskPerctGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).OfflineNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).PreAlertNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).AlmNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).NormalNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).RiskLevelGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).RiskPerctGlb.ToString("f5")
                 Next i
 
                 '----Add apps' couter....
@@ -434,8 +434,8 @@ Public CfgFileName As String = "PMPtnEngine.cfg"    'CFG file name
                     valList4Write = valList4Write & "," & Units(i).TotInputNum.ToString("f5")
 
                     '全局标签赋值
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).TotalInputNumGlb.ToString("f5")
-                    valList4Write = valList4Write & "," & Units(Mdls(i).UnitNo - 1).TotalAppNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).TotalInputNumGlb.ToString("f5")
+                    valList4Write = valList4Write & "," & Units(i).TotalAppNumGlb.ToString("f5")
                 Next i
 
                 For j = 0 To NumApp - 1
@@ -1273,10 +1273,10 @@ ex:
     End Function
 
     ''' <summary>
-    ''' One line per app, followed by a blank line: name, status, three PC coordinates and
+    ''' One line per app, followed by a blank line: name, running status, three PC coordinates and
     ''' initialization time. The file is rewritten on every call.
     ''' </summary>
-    Public Sub CreateBufferFile4Expert()
+    Public Function CreateBufferFile4Expert() As Boolean
         Dim bufferfilefull As String = ParentPath & "ContributionFile4Expert.tmp"
         Dim tmpcontent As String
         Dim i As Integer
@@ -1284,16 +1284,17 @@ ex:
         Try
             tmpcontent = ""
             For i = 0 To NumApp - 1
-                tmpcontent = tmpcontent & Mdls(i).NameMdl & "," & Mdls(i).MdlSts & "," & Mdls(i).PMCoordinate(0).ToString("f5") _
+                tmpcontent = tmpcontent & Mdls(i).NameMdl & "," & Mdls(i).RunningSts & "," & Mdls(i).PMCoordinate(0).ToString("f5") _
                     & "," & Mdls(i).PMCoordinate(1).ToString("f5") _
                     & "," & Mdls(i).PMCoordinate(2).ToString("f5") & "," & Mdls(i).InitElapesdTime.ToString("f5")
                 tmpcontent = tmpcontent & vbCrLf & vbCrLf
             Next i
             My.Computer.FileSystem.WriteAllText(bufferfilefull, tmpcontent, False, System.Text.Encoding.UTF8)
+            Return True
         Catch ex As Exception
             msgStr = msgStr & "Error: WriteContrbtFile function exception error." & vbCrLf
         End Try
-    End Sub
+    End Function
 
     Public Sub ReadMdlCfg(ByVal MdlNumber As Integer)
 
@@ -2124,7 +2125,7 @@ ex:
                 array_tmp = Split(list_tmp(j + Num_head + 2 + k), "=")
                 'specify the model numebr of the unit
                 Mdls(j + NumApp).NameMdl = array_tmp(1)
-                Mdls(j + NumApp).RunStop = array_tmp(2)
+                Mdls(j + NumApp).RunStop = Split(array_tmp(2), ",")(0)
                 ' Backdated so ReadMdlCfg always reads the model file on a cfg reload.
                 Mdls(j + NumApp).CfgDate = Now.AddYears(-10)
                 msgStr = msgStr & "Model CFG file date/time is initialized by " & Mdls(j + NumApp).CfgDate & vbCrLf
