@@ -62,19 +62,33 @@ Public Class PMPtnExpert
 
         On Error GoTo ErrorHandler
 
+        Dim Sts As Long
+        Sts = EncryptLic.VerifyLics()
+        ' Only status 100100 counts as a valid licence. On any other status the pass is skipped,
+        ' and the message is written at Jumpout.
+        If Sts <> 100100 Then
+            msgStr = msgStr & "Error: License is not valid !! reference no. " & CStr(Sts) & vbCrLf
+            GoTo Jumpout
+        End If
+        ExpertPass()
+Jumpout:
+        ' The log is flushed and cleared once per pass.
+        PMPtnExpertFuncs.PMDll.WriteMsgFile(MsgFileName, msgStr)
+        msgStr = vbCrLf
+        Timer1.Start()
+        Exit Sub
+' The log is not written here; the error line waits for the next flush.
+ErrorHandler:
+        msgStr = msgStr + "Error: Timer sub exit abnormally." & vbCrLf
+        Timer1.Start()
+    End Sub
+
+    ' The tick's work behind the licence check; an error here goes to the tick's ErrorHandler.
+    Public Shared Sub ExpertPass()
         Dim iApp As Integer
         Dim jApp As Integer
         Dim kApp As Integer
         Dim IApps As Integer
-        Dim Sts As Long
-        Sts = EncryptLic.VerifyLics()
-        ' Only status 100100 counts as a valid licence. On any other status the pass is skipped,
-        ' and the message stays in msgStr until the next write at Jumpout.
-        If Sts <> 100100 Then
-            msgStr = msgStr & "Error: License is not valid !! reference no. " & CStr(Sts) & vbCrLf
-            Timer1.Start()
-            Exit Sub
-        End If
         ' Wraps to 0 after 99999999 so the counter stays bounded.
         TimerCounter = CType(IIf(TimerCounter >= 99999999, 0, TimerCounter + 1), Long)
         Dim RetnStc As PMLib32.PMLib.PMReturn_Struct
@@ -82,15 +96,16 @@ Public Class PMPtnExpert
             ' Drops the last two path elements. BaseDirectory ends in a backslash, so the last
             ' element is empty and the result is the parent folder, e.g. "C:\PM\Bin\" gives
             ' {"C:","PM","Bin",""}, IApps = 1, RootPath = "C:\PM\".
-            Dim RootPathAray As String() = Split(ParentPath, "\")
+            Dim RootPathAray As String() = Split(ParentPath, IO.Path.DirectorySeparatorChar)
             RootPath = ""
             IApps = UBound(RootPathAray) - 2
             RootPath = RootPathAray(0)
             For jApp = 1 To IApps
-                RootPath = RootPath & "\" & RootPathAray(jApp)
+                RootPath = RootPath & IO.Path.DirectorySeparatorChar & RootPathAray(jApp)
             Next jApp
-            RootPath = RootPath & "\"
+            RootPath = RootPath & IO.Path.DirectorySeparatorChar
             msgStr = msgStr & "RootPath= " & RootPath & vbCrLf
+            If EFC21Dll.DbCommOcxFC7 Is Nothing Then EFC21Dll.DbCommOcxFC7 = DbCom
             If ReadCfg() = False Then
                 msgStr = msgStr & "Error: First time read prj cfg file failed!!" & vbCrLf
             Else
@@ -238,22 +253,13 @@ Public Class PMPtnExpert
             End If
         End If
 Jumpout:
-        ' The log is flushed and cleared once per pass.
-        PMPtnExpertFuncs.PMDll.WriteMsgFile(MsgFileName, msgStr)
-        msgStr = vbCrLf
-        Timer1.Start()
-        Exit Sub
-' The log is not written here; the error line waits for the next flush.
-ErrorHandler:
-        msgStr = msgStr + "Error: Timer sub exit abnormally." & vbCrLf
-        Timer1.Start()
     End Sub
 
     Public Sub New()
         MyBase.New()
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
-        ParentPath = AppDomain.CurrentDomain.BaseDirectory
+        ParentPath = AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         ' File names become absolute under the service's base directory. The constructor runs
         ' once, so the prefix is added once.
         MsgFileName = ParentPath & MsgFileName
