@@ -153,10 +153,10 @@ SUCCESS:
         ' an exception is thrown while loading the form.
         Dim txtLine As String = My.Computer.FileSystem.ReadAllText(FullPMPtnEngineCfgFileName)
 
-        Dim varString() As String = Split(txtLine, "=")
+        Dim varString() As String = Split(Split(txtLine, vbCrLf)(0), "=")
 
-        ' The text between the first and second "=" becomes the caption suffix. For example,
-        ' "KEY=7" gives "Turn ON WB Project 7".
+        ' The value on the first line becomes the caption suffix. For example, "PRJNAME=7"
+        ' gives "Turn ON WB Project 7".
         Button5_StartPrj.Text = "Turn ON WB Project " & varString(1)
         'Put the name of system services here
         MyServices(0).Name = "PMPtnData"
@@ -432,17 +432,14 @@ SUCCESS:
     End Sub
     Private Function SetServiceStartType(ByVal ServiceName As String, ByVal StartType As String) As Boolean
         Try
-            ' With Wait set to False, Shell returns as soon as sc is launched. Only a launch
-            ' failure reaches the Catch; a failing sc command still returns True. sc requires the
-            ' space after "start=".
-            Shell("sc config " & ServiceName & " start= " & StartType, AppWinStyle.MinimizedFocus, False)
+            ' sc.exe does not exist here and mono-service keeps no start type, so there is nothing
+            ' to set: "sc config <name> start= <type>" has no counterpart.
 
         Catch ex As Exception
             MsgBox("Can NOT set start type of " & ServiceName & " " & StartType, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
             Return False
         End Try
-        ' Gives the detached sc process time to finish before RefreshForm reads service state
-        ' again.
+        ' A pause before RefreshForm reads service state again.
         System.Threading.Thread.Sleep(3000)
         Return True
     End Function
