@@ -3,7 +3,9 @@ Imports System.Threading
 
 Public Class Form1
     Public Counter As Integer = 0
-    Private Declare Sub Sleep Lib "kernel32" (ByVal dwMilliseconds As Integer)
+    Private Sub Sleep(ByVal dwMilliseconds As Integer)
+        Thread.Sleep(dwMilliseconds)
+    End Sub
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
 
@@ -14,7 +16,7 @@ Public Class Form1
         Dim i As Integer
         Dim fCount As Long
         Dim difference As Long
-        Dim appData As String = "C:\ProgramData\AppData\Local\Systems\Apps\Security\lic\"
+        Dim appData As String = My.Settings.WorkingPath
         Dim tmpFile As String = appData + "XTM9PW666.tmp"
         Dim pathLoc As String
         Dim srcFile As String
@@ -29,7 +31,7 @@ Public Class Form1
 
         ' Replace is case-sensitive here. If the picked path lacks "\WB.Lic", pathLoc stays the
         ' licence file itself and that file is what gets backed up.
-        pathLoc = Replace(ComboBox1.Text, "\WB.Lic", "\WBpwd.Lic")
+        pathLoc = Replace(ComboBox1.Text, IO.Path.DirectorySeparatorChar & "WB.Lic", IO.Path.DirectorySeparatorChar & "WBpwd.Lic")
         ' The folder text must end with a backslash because file names are appended directly. The
         ' default path and the browse handler both supply one.
         srcFile = ComboBox2.Text & "AppmCustomerInfo.dll"
@@ -64,7 +66,7 @@ Public Class Form1
 
             ' This removes every top-level .TMP file, including the tmpFile left by an earlier
             ' run, before it is created again.
-            Dim fList = My.Computer.FileSystem.GetFiles(appData, FileIO.SearchOption.SearchTopLevelOnly, "*.TMP")
+            Dim fList = My.Computer.FileSystem.GetFiles(appData, FileIO.SearchOption.SearchTopLevelOnly, "*.tmp")
             fCount = fList.Count
             If fCount > 0 Then
                 For i = 0 To fCount - 1
@@ -124,12 +126,12 @@ errorHandler:
             OpenFileDialog2.FileName = "*.exe"
             If OpenFileDialog2.ShowDialog() = Windows.Forms.DialogResult.OK Then
 
-                path = Split(OpenFileDialog2.FileName, "\")
+                path = Split(OpenFileDialog2.FileName, IO.Path.DirectorySeparatorChar)
                 ' This drops the last element, the exe name, so "C:\A\B\GallenexUpdate.exe" gives
                 ' "C:\A\B\".
                 index = UBound(path) - 1
                 For i = 0 To index
-                    tmp = tmp + path(i) + "\"
+                    tmp = tmp + path(i) + IO.Path.DirectorySeparatorChar
                 Next
                 ComboBox2.Items(0) = tmp
 
@@ -168,7 +170,7 @@ errorHandler:
         OpenFileDialog2.Title = "Select Path GALLENEX installed"
         OpenFileDialog2.Filter = "|GallenexUpdate.exe"
 
-        ComboBox2.Text = "C:\Program Files (x86)\SYTEVEL\WormBox\Bin\"
+        ComboBox2.Text = My.Settings.InstallPath
 
     End Sub
 

@@ -39,5 +39,36 @@ Namespace My
                 Return defaultInstance
             End Get
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("C:\Program Files (x86)\SYTEVEL\WormBox\Bin\")>  _
+        Public ReadOnly Property InstallPath() As String
+            Get
+                Return CType(Me("InstallPath"),String)
+            End Get
+        End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("C:\ProgramData\AppData\Local\Systems\Apps\Security\lic\")>  _
+        Public ReadOnly Property WorkingPath() As String
+            Get
+                Return CType(Me("WorkingPath"),String)
+            End Get
+        End Property
     End Class
+    
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+        
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.GallenexUpdate.My.MySettings
+            Get
+                Return Global.GallenexUpdate.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace
