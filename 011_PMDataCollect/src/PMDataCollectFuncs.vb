@@ -12,7 +12,7 @@ Imports DBCOMMOCXLibFC7
 
 Module PMDataCollectFuncs
 
-    Public binPath As String = System.AppDomain.CurrentDomain.BaseDirectory
+    Public binPath As String = System.AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
     Public WebServiceClass As New ZalviRen.Class1
 
     Public connectionMode As Int32 = 0 '0-web service only; 1-INA only; 2- both
@@ -149,8 +149,8 @@ Module PMDataCollectFuncs
     ''' </summary>
     Public write_BufferDataFiles() As String = {binPath + "Write_BufferDataFileOfEngine.tmp", _
                                                      binPath + "Write_BufferDataFileOfExpert.tmp", _
-                                                     binPath + "Write_DebugHiLo2DB.tmp"}
-    Public numOfFiles2DB As Int32 = 3
+                                                     binPath + "Write_DebugHiLo2DB.tmp", binPath + "WriteOnce_DataOfExpert.tmp"}
+    Public numOfFiles2DB As Int32 = 4
     Public fileExistFlag(numOfFiles2DB) As Int32
 
     ' common buffers for 4 services use   --------------
@@ -923,9 +923,9 @@ L0:
 
         For j = 0 To MdlInput(MdlNumber).NumInput - 1
             RawValueTemp(j) = MdlInput(MdlNumber).ValueRaw(j, 0)
-            For ReturnNum = 0 To MaxHistoryNum - 2
+            For ReturnNum = MaxHistoryNum - 1 To 1 Step -1
 
-                MdlInput(MdlNumber).ValueRaw(j, ReturnNum) = MdlInput(MdlNumber).ValueRaw(j, ReturnNum + 1)
+                MdlInput(MdlNumber).ValueRaw(j, ReturnNum) = MdlInput(MdlNumber).ValueRaw(j, ReturnNum - 1)
 
             Next
 
@@ -1611,9 +1611,9 @@ L1:
         ' binPath ends with a separator, since buffer file names are appended to it directly.
         ' Dropping the last two split parts therefore removes the empty tail and the program
         ' folder. Example: "C:\PM\bin\" gives "C:\PM\APP" and "C:\PM\DB".
-        tempstr = Split(binPath, "\")
+        tempstr = Split(binPath, IO.Path.DirectorySeparatorChar)
         For ii = 0 To UBound(tempstr) - 2
-            PmPath &= tempstr(ii) & "\"
+            PmPath &= tempstr(ii) & IO.Path.DirectorySeparatorChar
         Next
 
         DBPath = PmPath & "DB"
@@ -1647,9 +1647,9 @@ L0:
         Try
 
             PmPath = ""
-            tempstr = Split(binPath, "\")
+            tempstr = Split(binPath, IO.Path.DirectorySeparatorChar)
             For ii = 0 To UBound(tempstr) - 2
-                PmPath &= tempstr(ii) & "\"
+                PmPath &= tempstr(ii) & IO.Path.DirectorySeparatorChar
             Next
 
             For MdlNumber = 0 To NumApp
