@@ -7,7 +7,7 @@ Public Class Form1
 
     Public RootPath As String
     Public PrjFilePath As String = ""
-    Public SourcePrjRootPath As String = "C:\Program Files (x86)\SYTEVEL\WormBox"
+    Public SourcePrjRootPath As String = My.Settings.SourcePrjRootPath
     Public ProjectName As String
 
 
@@ -80,7 +80,7 @@ Public Class Form1
             'Backup original CFG
             Threading.Thread.Sleep(500)
             ' This copies every top-level *.cfg in bin, not only the five named in the descriptor.
-            For Each CfgFile As String In My.Computer.FileSystem.GetFiles(SourcePrjRootPath + "\bin", FileIO.SearchOption.SearchTopLevelOnly, "*.cfg")
+            For Each CfgFile As String In My.Computer.FileSystem.GetFiles(SourcePrjRootPath + "\Bin", FileIO.SearchOption.SearchTopLevelOnly, "*.cfg")
                 My.Computer.FileSystem.CopyFile(CfgFile, PrjFilePath + "\" + ProjectName + "\" + Path.GetFileName(CfgFile), True)
             Next
 
@@ -96,8 +96,8 @@ Public Class Form1
             For idx = 0 To aa.Count - 1
                 ' APP subfolders without an Mdl folder copy nothing but still advance the progress
                 ' count.
-                If My.Computer.FileSystem.DirectoryExists(aa.Item(idx) + "\Mdl") Then
-                    For Each MdlFile As String In My.Computer.FileSystem.GetFiles(aa.Item(idx) + "\Mdl")
+                If My.Computer.FileSystem.DirectoryExists(aa.Item(idx) + "\MDL") Then
+                    For Each MdlFile As String In My.Computer.FileSystem.GetFiles(aa.Item(idx) + "\MDL")
                         ' All Mdl files go into one flat folder with overwrite on. A file name
                         ' that appears in several APP folders ends up as the copy from the last
                         ' folder read.
