@@ -941,13 +941,13 @@ Public Class Form1
         Try
             ' The folder is everything up to and including the last "\", so "C:\Prj\A.PMPrj" gives
             ' "C:\Prj\". A name with no "\" is rejected.
-            ALine = Split(FullFileName, "\") ' Split (<string expression>, <delimiter character>)
+            ALine = Split(FullFileName, IO.Path.DirectorySeparatorChar) ' Split (<string expression>, <delimiter character>)
             If UBound(ALine) < 1 Then
                 TextBox2_Msg.Text = TextBox2_Msg.Text & "Project File does NOT exist !" & vbCrLf
                 Return False
             End If
             For i = 0 To UBound(ALine) - 1
-                sLine = sLine & ALine(i) & "\"
+                sLine = sLine & ALine(i) & IO.Path.DirectorySeparatorChar
             Next i
             PrjFilePath = sLine
 
