@@ -45,7 +45,8 @@ Public Class Form1
     Public FullPrjFileName As String = ""
     Public PrjFilePath As String = ""
 
-    Public Const DestRootPath As String = "C:\Program Files (x86)\SYTEVEL\WormBox\"
+    ' The deploy root: setting DestRootPath in PMMngrDeploy.exe.config, relative to this program's folder.
+    Public Shared DestRootPath As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, If(System.Configuration.ConfigurationManager.AppSettings("DestRootPath"), "C:\Program Files (x86)\SYTEVEL\WormBox\")))
     Public SvrIP As String
     Public SvrPort As Integer
     Public SimuEnable As Boolean
@@ -112,9 +113,9 @@ Public Class Form1
                     Next
                 ElseIf Microsoft.VisualBasic.Left(AllLine(i), 9) = "NUMGROUPS" Then
                     SubLine = Split(AllLine(i), "=")
-                    ' The group name is the text after the second "=". For example,
-                    ' "NUMGROUPS=3=GrpA" gives "GrpA". A line with fewer than two "=" throws.
-                    Units(Index_UnitName - 1).GrpName = SubLine(2)
+                    ' The group names are the text after the second "=". For example,
+                    ' "NUMGROUPS=3=GrpA" gives "GrpA"; "NUMGROUPS=0" gives no name.
+                    Units(Index_UnitName - 1).GrpName = If(UBound(SubLine) > 1, SubLine(2), "")
                 ElseIf Microsoft.VisualBasic.Left(AllLine(i), 15) = "NUMSHIFTSPERDAY" Then
                     SubLine = Split(AllLine(i), "=")
                     Units(Index_UnitName - 1).NumShiftPerDay = CInt(SubLine(1))
@@ -123,6 +124,57 @@ Public Class Form1
                     ' Only the first entry of the ";" list is kept. For example, "A;B" gives "A".
                     SubSubLine = Split(SubLine(1), ";")
                     Units(Index_UnitName - 1).ContactEmail = SubSubLine(0)
+                End If
+            Next
+            Return True
+        Catch ex As Exception
+            ShowMsg(ex.Message)
+            Return False
+        End Try
+    End Function
+
+    ''' <summary>
+    ''' Reads the project name, the units and their applications from PMPtnEngine.cfg, as PMMnge
+    ''' writes it. Each application's model and expert files come from the project folder and go to
+    ''' APP\name\MDL under the deploy root; its inputs are the tags on the model file's first line.
+    ''' </summary>
+    Private Function ReadPtnEngineCfg(fileName As String) As Boolean
+        Dim Buf As String = ""
+        Dim AllLine() As String
+        Dim SubLine() As String
+        Dim i As Integer
+        Dim U As Integer = 0
+        Dim M As Integer = 0
+
+        Try
+            Buf = My.Computer.FileSystem.ReadAllText(fileName)
+            AllLine = Split(Buf, vbCrLf)        ' Split into lines
+            NumApps = 0
+            For i = 0 To UBound(AllLine)
+                SubLine = Split(AllLine(i), "=")
+                If Microsoft.VisualBasic.Left(AllLine(i), 8) = "PRJNAME=" Then
+                    ProjectName = SubLine(1)
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 9) = "NUMUNITS=" Then
+                    NumUnits = CInt(SubLine(1))
+                    ReDim Units(NumUnits - 1)
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 9) = "UNITNAME=" Then
+                    U = U + 1
+                    Units(U - 1).Name = SubLine(1)
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 16) = "NUMAPPLICATIONS=" Then
+                    Units(U - 1).NumMdl = SubLine(1)
+                    ReDim Units(U - 1).Mdl(Units(U - 1).NumMdl - 1)
+                    NumApps = NumApps + Units(U - 1).NumMdl
+                    M = 0
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 7) = "MDLNAME" Then
+                    M = M + 1
+                    With Units(U - 1).Mdl(M - 1)
+                        .Name = SubLine(1)
+                        .SourceMdlFile = PrjFilePath & .Name & ".mdl"
+                        .DestMdlFile = DestRootPath & "APP\" & .Name & "\MDL\" & .Name & ".mdl"
+                        .SourceExptFile = PrjFilePath & .Name & ".expt"
+                        .DestExptFile = DestRootPath & "APP\" & .Name & "\MDL\" & .Name & ".expt"
+                        .NumInput = UBound(Split(Split(My.Computer.FileSystem.ReadAllText(.SourceMdlFile), vbCrLf)(0), ","))
+                    End With
                 End If
             Next
             Return True
@@ -486,14 +538,14 @@ Public Class Form1
         End If
         Try
             ' The project folder is the path minus its last segment. For example, "D:\Prj\A.PMPrj"
-            ' gives "D:\Prj\". A path with no "\" is rejected.
-            SubLine = Split(FullFileName, "\")
+            ' gives "D:\Prj\". A path with no separator is rejected.
+            SubLine = Split(FullFileName, IO.Path.DirectorySeparatorChar)
             If UBound(SubLine) < 1 Then
                 ShowMsg("Project File does NOT exist !")
                 Return False
             End If
             For i = 0 To UBound(SubLine) - 1
-                Buf = Buf & SubLine(i) & "\"
+                Buf = Buf & SubLine(i) & IO.Path.DirectorySeparatorChar
             Next
             PrjFilePath = Buf
             '-----------------------------------------------------------------------
