@@ -1258,6 +1258,7 @@ L0:
                 ' one stops loading and returns False.
                 If RemoteSvrIP <> CustomerInfo.LicenseIP Then
                     msgStr &= "Warning: The license is only for GALLENEX end-user！" & vbCrLf & "警告:本授权仅供APM使用！其它用户请合法获取您的授权。" & vbCrLf
+                    FileClose(CfgNum)
                     Exit Function
                 End If
 
@@ -1265,6 +1266,7 @@ L0:
                 ' 10, the tenth block is rejected.
                 If NumApp >= CustomerInfo.MaxMdlNum - 1 Then
                     msgStr &= "Warning: Total number of applications is over limit (" & CustomerInfo.MaxMdlNum & ")." & vbCrLf & "警告:在线应用已经超过授权数量(" & CustomerInfo.MaxMdlNum & ")。" & vbCrLf
+                    FileClose(CfgNum)
                     Exit Function
                 End If
                 Buffer = LineInput(CfgNum)
@@ -1422,6 +1424,7 @@ L0:
                                 tmpNum = SearchInputNo(CfgDataArray(1), NumApp)
                                 If tmpNum < 0 Then
                                     msgStr &= "Error: Can't find no. " & CStr(outcount + 1) & " output tag name of Model " & MdlInput(NumApp).NameMdl & vbCrLf
+                                    FileClose(CfgNum)
                                     Exit Function
                                 End If
 
