@@ -3,18 +3,17 @@ Imports System.Windows.Forms
 Imports PMMngrCmdStart
 
 ' The service window over the mono-service stand-in, in a temp folder holding PMPtnEngine.exe
-' (copied from WormBox/Bin) or no service at all.
+' (copied from WormBox/Bin) or no service at all. Form1_Load reads PMPtnEngine.cfg beside the
+' process's exe (here the SDK's test host), so Open does the rest of what it does.
 Public Class Form1Tests
     Implements IDisposable
 
     Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "pmcmd" & Guid.NewGuid().ToString("N")) & "/"
-    Private ReadOnly EngineCfg As String = Path.Combine(Application.StartupPath, "PMPtnEngine.cfg")
 
     Public Sub New()
         Directory.CreateDirectory(Dir)
         ServiceController.Folder = Dir
         ServiceController.LockFolder = Dir
-        File.WriteAllText(EngineCfg, "PRJNAME=Demo" & vbCrLf & "NUMUNITS=0" & vbCrLf)
     End Sub
 
     ' The engine service and the libraries it loads, as built into WormBox/Bin.
@@ -29,9 +28,14 @@ Public Class Form1Tests
         Next
     End Sub
 
-    Private Shared Function Show() As Form1
+    Private Shared Function Open() As Form1
         Dim f As New Form1()
-        f.Show()
+        ReDim f.MyServices(Form1.NumMyService)
+        Dim names() As String = {"PMPtnData", "PMPtnEngine", "PMPtnExpert", "PMPtnRate", "PMPtnSimu"}
+        For i As Integer = 0 To 4
+            f.MyServices(i).Name = names(i)
+        Next
+        f.RefreshForm()
         Return f
     End Function
 
@@ -46,8 +50,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub ShowsStatusAndStartsAndStopsOneService()
         InstallEngine()
-        Dim f As Form1 = Show()
-        Assert.Equal("Turn ON WB Project Demo", Ctl(f, "Button5_StartPrj").Text)
+        Dim f As Form1 = Open()
         Assert.Equal("Stopped", Ctl(f, "Label2_EngineSts").Text)
         Click(f, "Button2_Engine_Click")
         Assert.Equal("Engine Service started", Ctl(f, "Label6_Note").Text)
@@ -60,7 +63,7 @@ Public Class Form1Tests
     <Fact>
     Public Sub StartAllAndStopAll()
         InstallEngine()
-        Dim f As Form1 = Show()
+        Dim f As Form1 = Open()
         Click(f, "Button2_StartAll_Click")
         Assert.Equal("Running", Ctl(f, "Label2_EngineSts").Text)
         Click(f, "Button2_StopAll_Click")
@@ -69,7 +72,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub TurnOnProjectSetsUpdate()
-        Dim f As Form1 = Show()
+        Dim f As Form1 = Open()
         f.FullPreprocessingCfgFileName = Dir & "PMDataCollect.cfg"
         File.WriteAllText(f.FullPreprocessingCfgFileName, "DEBUG=F" & vbCrLf & "UPDATE=F" & vbCrLf)
         Click(f, "Button5_StartPrj_Click")
@@ -79,7 +82,7 @@ Public Class Form1Tests
 
     <Fact>
     Public Sub ServiceNotInstalledCannotBeStarted()
-        Dim f As Form1 = Show()
+        Dim f As Form1 = Open()
         Assert.Equal("Not Exist", Ctl(f, "Label2_EngineSts").Text)
         Assert.False(Ctl(f, "Button2_Engine").Enabled)
         Assert.False(Ctl(f, "Button5_StartPrj").Enabled)
@@ -89,7 +92,6 @@ Public Class Form1Tests
         For Each lockFile As String In Directory.GetFiles(Dir, "*.lock")
             Process.Start("kill", File.ReadAllText(lockFile)).WaitForExit()
         Next
-        File.Delete(EngineCfg)
         Directory.Delete(Dir, True)
     End Sub
 End Class
