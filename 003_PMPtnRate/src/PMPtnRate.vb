@@ -128,7 +128,7 @@ Public Class PMPtnRate
             'Root Path is the parent path of PMService executable file (PreSet.exe)
             'e.q. If  PreSet.exe location is c:\appm\presetconfig\bin\preset.exe
             'Root Path is c:\appm
-            ParentPathStrings = Split(PMPtnRateFuncs.ParentPath, "\")
+            ParentPathStrings = Split(PMPtnRateFuncs.ParentPath, IO.Path.DirectorySeparatorChar)
             PMPtnRateFuncs.RootPath = ""
             ' When ParentPath ends in a backslash, the split's last piece is empty, so dropping
             ' two pieces removes it and the last folder. For example, "C:\appm\presetconfig\bin\"
@@ -136,9 +136,9 @@ Public Class PMPtnRate
             TotalPieces = UBound(ParentPathStrings) - 2
             PMPtnRateFuncs.RootPath = ParentPathStrings(0)
             For i = 1 To TotalPieces
-                PMPtnRateFuncs.RootPath = PMPtnRateFuncs.RootPath & "\" & ParentPathStrings(i)
+                PMPtnRateFuncs.RootPath = PMPtnRateFuncs.RootPath & IO.Path.DirectorySeparatorChar & ParentPathStrings(i)
             Next
-            PMPtnRateFuncs.RootPath = PMPtnRateFuncs.RootPath & "\"
+            PMPtnRateFuncs.RootPath = PMPtnRateFuncs.RootPath & IO.Path.DirectorySeparatorChar
             PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "RootPath= " & PMPtnRateFuncs.RootPath)
 
             If Not PMPtnRateFuncs.ReadCfg() Then
@@ -289,7 +289,7 @@ Timer1_Elapsed_Error:
         'The configuration file and msg file are located at the current directory.
         'For example, if PreSet.exe runs at C:\PM\Bin,
         'then the configuration file and msg file are at the same directory.
-        PMPtnRateFuncs.ParentPath = System.AppDomain.CurrentDomain.BaseDirectory
+        PMPtnRateFuncs.ParentPath = System.AppDomain.CurrentDomain.BaseDirectory.TrimEnd(IO.Path.DirectorySeparatorChar) & IO.Path.DirectorySeparatorChar
         ' This prefixes the field in place, so it depends on New running once per process. A
         ' second instance would add the path twice.
         PMPtnRateFuncs.MsgFileName = PMPtnRateFuncs.ParentPath & PMPtnRateFuncs.MsgFileName

@@ -430,10 +430,10 @@ Partial Module PMPtnRateFuncs
             ' The first shift start becomes decimal hours, so 06:30 gives 6.5.
             Units(UnitNo).ShiftTimes(0) = Units(UnitNo).FirstShiftTime.Hour + _
                                             Units(UnitNo).FirstShiftTime.Minute / 60
-            ' This always fills three later start times from ShiftPeriod(0..2), whatever
-            ' NumShiftsPerDay is. Mod 24 wraps past midnight, so a start of 22 plus a period of 8
+            ' This fills at least three later start times from ShiftPeriod(0..2), and one for each
+            ' shift of the day. Mod 24 wraps past midnight, so a start of 22 plus a period of 8
             ' gives 6.
-            For GrpNo = 1 To 3
+            For GrpNo = 1 To Math.Max(3, Units(UnitNo).NumShiftsPerDay - 1)
                 Units(UnitNo).ShiftTimes(GrpNo) = (Units(UnitNo).ShiftTimes(GrpNo - 1) + _
                                                     Units(UnitNo).ShiftPeriod(GrpNo - 1)) Mod 24
             Next

@@ -53,7 +53,7 @@ Partial Module PMPtnRateFuncs
         ' tag is read back, so a failed read returns False and keeps the old value.
         RetVal(0) = Val
         TagNames(0) = TagName
-        Ret = EFC21_GetData(TagNames, 1, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
+        Ret = EFC21Dll.EFC21_GetData(TagNames, 1, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
 
         If Ret <> 1 Then
             PMDll.WriteMsgFile(MsgFileName, "Error: Read value from DB : " & TagName)
@@ -102,7 +102,7 @@ Line1:
         RetVal(2) = Units(Num).Rpts.Type6Period
         TagNames(2) = Units(Num).Rpts.Type6PeriodTag
 
-        Ret = EFC21_GetData(TagNames, 3, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
+        Ret = EFC21Dll.EFC21_GetData(TagNames, 3, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
 
         If Ret <> 3 Then
             PMDll.WriteMsgFile(MsgFileName, "Error: Read value from DB for APP /number of var/Actual read var number : " & Units(Num).NameUnit & " / " & 3 & " / " & Ret)
@@ -367,7 +367,7 @@ Line1:
         Next i
 
 
-        Ret = EFC21_GetData(TagNames, 9 * Units(UnitNum).NumMdls, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
+        Ret = EFC21Dll.EFC21_GetData(TagNames, 9 * Units(UnitNum).NumMdls, RetVal, RemoteSvrIP, RemoteSvrPort, LocalIP, LocalPort, FirstRun, TimerCounter)
 
         ' Nothing is copied back unless every requested tag was read, so a partial read leaves all
         ' model values unchanged.

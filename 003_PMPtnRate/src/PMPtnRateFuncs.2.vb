@@ -54,7 +54,7 @@ Partial Module PMPtnRateFuncs
     ''' starts with the system directory as its current directory, not its install folder, so it
     ''' must be combined with a full path before use.
     ''' </summary>
-    Private MsgFileName As String = "PMPtnRate.dbg"
+    Public MsgFileName As String = "PMPtnRate.dbg"
 
     ''' <summary>
     ''' Debug output is on from startup until something assigns False.

@@ -3,9 +3,6 @@ Imports System.Net.Mail
 
 
 Partial Module PMPtnRateFuncs
-    'SMTP mailServerport     number
-    'sender email account password.
-    Public Const SmtpSenderAccountPwd = "YOUR_SMTP_PASSWORD"
 
 
     ''' <summary>
@@ -351,8 +348,8 @@ Partial Module PMPtnRateFuncs
                     Exit For
                 End If
 
-                For Each element As Object In InputEV
-                    element = If(element > 2, -1, element)
+                For element As Integer = 0 To UBound(InputEV)
+                    InputEV(element) = If(InputEV(element) > 2, -1, InputEV(element))
                 Next
 
                 sMax = MaxMin(InputEV, 30, "Max")
@@ -374,8 +371,8 @@ Partial Module PMPtnRateFuncs
                             PMDll.WriteMsgFile(MsgFileName, "Error: Check TimelyMsg function read tag failed: SourceSSstsTag: " & Now().AddMinutes(-37) & "/" & Now().AddMinutes(-7) & "/" & Units(i).Mdls(j).SourceSSstsTag)
                         Else
 
-                            For Each element As Object In InputEVSS
-                                element = If(element > 2, -1, element)
+                            For element As Integer = 0 To UBound(InputEVSS)
+                                InputEVSS(element) = If(InputEVSS(element) > 2, -1, InputEVSS(element))
                             Next
 
                             sMaxSS = MaxMin(InputEVSS, 30, "Max")

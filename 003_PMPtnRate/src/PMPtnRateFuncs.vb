@@ -18,7 +18,6 @@ Partial Module PMPtnRateFuncs
     ''' </summary>
     Public debugShowMsg As String
     Public Const SmtpSenderAccount = "reports@mailer.example"
-    Public Const SmtpSenderAccountPwd = "SMTP_PASSWORD_PLACEHOLDER"
     Public Const SmtpFrom = "reports@mailer.example"
     Public Const BccMe = ""
     Public Const RptWindow = 10800

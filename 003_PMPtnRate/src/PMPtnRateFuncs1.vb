@@ -3,6 +3,15 @@ Option Explicit On
 
 Partial Module PMPtnRateFuncs
 
+    ' Report types, as read from REPORT_STS.L5 and as MailReportEnable's (shift,D,W,M,S,Y) slots.
+    Public Enum RptType
+        Shift = 0
+        Daily = 1
+        Weekly = 2
+        Monthly = 3
+        Quarterly = 4
+        Yearly = 5
+    End Enum
 
     ''' <summary>
     ''' One rating model. Each value field has a matching Tag field holding the server tag it is
