@@ -2,7 +2,6 @@ Imports unvell.ReoGrid
 Imports unvell.ReoGrid.DataFormat
 Imports unvell.ReoGrid.Graphics
 Imports System.Threading.Thread
-Imports System.IO.File
 Imports System.ComponentModel
 Imports System.Drawing.Color
 

@@ -1,4 +1,3 @@
-Imports System.IO.File
 Imports AxDBCOMMOCXLibFC7
 Imports unvell.ReoGrid
 Imports System.Drawing

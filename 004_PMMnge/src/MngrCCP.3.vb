@@ -17,7 +17,6 @@ Partial Public Class MngrCCP
 
     'Processed Data binding
 
-    Public Const viewAngleCCP = 35.0
 
     ''' <summary>
     ''' Drawing goes to a Graphics from CreateGraphics, which is not kept, so any later repaint of
@@ -42,7 +41,7 @@ Partial Public Class MngrCCP
                     ' none; later calls just hide the two icons.
                     PictureBox_WB.Controls.Add(picBoxHd3D)
                     picBoxHd3D.Hide()
-                    If Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
+                    If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
                         PictureBox_WB.Controls.Add(picBoxOpt3D)
                         picBoxOpt3D.Hide()
                     End If
@@ -75,7 +74,7 @@ Partial Public Class MngrCCP
                 P2(1) = FrontviewCenter(1) + YRadius
                 g.DrawEllipse(pen1, P1(0), P1(1), P2(0) - P1(0), P2(1) - P1(1))
 
-                If Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
+                If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
 
                     r = GradientBrushLocation(OptLocFrontView(0), OptLocFrontView(1), FrontviewCenter(0), FrontviewCenter(1), XRadius, YRadius)
                     ' Only r(0) = 1 marks success. On failure a message is shown and drawing goes
@@ -151,7 +150,7 @@ Partial Public Class MngrCCP
                 P1(1) = TopviewCenter(1) - 32
                 ' 428 is 2 × XRadius, and 64 is twice the 32 px z semi-axis used in calcNewPC3D.
                 g.DrawEllipse(pen1, P1(0), P1(1), 428, 64)
-                If Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
+                If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
 
                     r = GradientBrushLocation(OptLocTopView(0), OptLocTopView(1), TopviewCenter(0), TopviewCenter(1), XRadius, 32)
                     If r(0) <> 1 Then
@@ -206,7 +205,7 @@ Partial Public Class MngrCCP
                 P1(1) = SideviewCenter(1) - YRadius
                 ' 64 is twice the 32 px z semi-axis, and 384 is 2 × YRadius.
                 g.DrawEllipse(pen1, P1(0), P1(1), 64, 384)
-                If Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
+                If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
 
                     r = GradientBrushLocation(OptLocSideView(0), OptLocSideView(1), SideviewCenter(0), SideviewCenter(1), 32, YRadius)
                     If r(0) <> 1 Then
@@ -458,40 +457,40 @@ Partial Public Class MngrCCP
 
         FrontViewX = PC(0, 0)
         FrontViewY = PC(1, 0)
-        spinPC(0, 0, PC(0, 0), PC(1, 0), Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0),
-                Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), XRadius, YRadius, FrontViewX, FrontViewY)
+        spinPC(0, 0, PC(0, 0), PC(1, 0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0),
+                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), XRadius, YRadius, FrontViewX, FrontViewY)
         TopViewX = PC(0, 0)
         TopViewY = PC(2, 0)
-        spinPC(viewAngleCCP, 1, PC(0, 0), PC(2, 0), Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0),
-                Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), XRadius, 32, TopViewX, TopViewY)
+        spinPC(viewAngleCCP, 1, PC(0, 0), PC(2, 0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0),
+                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), XRadius, 32, TopViewX, TopViewY)
         SideViewX = PC(2, 0)
         SideViewY = PC(1, 0)
         ' -55 is fixed here and equals viewAngleCCP − 90 only by value, so changing viewAngleCCP
         ' does not move the side view.
-        spinPC(-55, 2, PC(2, 0), PC(1, 0), Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2),
-                Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), 32, YRadius, SideViewX, SideViewY)
+        spinPC(-55, 2, PC(2, 0), PC(1, 0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2),
+                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), 32, YRadius, SideViewX, SideViewY)
 
         'set location for front view point
-        FrontViewX = FrontviewCenter(0) + FrontViewX / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius
+        FrontViewX = FrontviewCenter(0) + FrontViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius
         ' Screen y grows downward, so data y is subtracted from the center.
-        FrontViewY = FrontviewCenter(1) - FrontViewY / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius
+        FrontViewY = FrontviewCenter(1) - FrontViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius
 
-        TopViewX = TopviewCenter(0) + TopViewX / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius
+        TopViewX = TopviewCenter(0) + TopViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius
         ' A zero z border would divide to Infinity or NaN in Double arithmetic, so the point is
         ' pinned to the view center instead.
-        If Abs(Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
+        If Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             TopViewY = TopviewCenter(1)
         Else
-            TopViewY = TopviewCenter(1) - TopViewY / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
+            TopViewY = TopviewCenter(1) - TopViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
         End If
 
 
-        If Abs(Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
+        If Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             SideViewX = SideviewCenter(0)
         Else
-            SideViewX = SideviewCenter(0) + SideViewX / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
+            SideViewX = SideviewCenter(0) + SideViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
         End If
-        SideViewY = SideviewCenter(1) - SideViewY / Units.Item(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius
+        SideViewY = SideviewCenter(1) - SideViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius
 
     End Sub
 

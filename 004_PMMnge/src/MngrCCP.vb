@@ -109,7 +109,6 @@ Partial Public Class MngrCCP
     Public Const ZRadiusTop As Integer = 32
     Public Const ZRadiusSide As Integer = 32
     Public Const CommonBias As Integer = 7
-    Public Const viewAngleCCP As Double = 35
 
     ''' <summary>
     ''' Each center is a two-element array with the first value at index 0 and the second at index

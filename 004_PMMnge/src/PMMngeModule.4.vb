@@ -10,7 +10,6 @@ Partial Module PMMngeModule
 
 #Region "Common Parameters Define begins"
     Public Const SafeBaseLoading As Double = 0.2  ' Base Loading can not be 0, so a safe base loading is used for base loading
-    Public Const SafeMean As Double = 50.0        ' mean<>0, because center varialbes can not enter 0
 #End Region
 
 #Region "Circulation Parameters begins"

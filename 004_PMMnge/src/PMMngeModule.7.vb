@@ -187,7 +187,7 @@ Partial Module PMMngeModule
                     Else
                         ' PrjPath is everything before the last backslash and PrjCfgName is the
                         ' file name. "C:\Prj\A\A.PMprj" gives "C:\Prj\A" and "A.PMprj".
-                        Dim mySplit() As String = Split(Form1.PrjOpenFileDialog.FileName, "\")
+                        Dim mySplit() As String = {IO.Path.GetDirectoryName(Form1.PrjOpenFileDialog.FileName), IO.Path.GetFileName(Form1.PrjOpenFileDialog.FileName)}
                         PrjPath = mySplit(0)
                         For i = 1 To UBound(mySplit) - 1
                             PrjPath = PrjPath & "\" & mySplit(i)
@@ -206,7 +206,7 @@ Partial Module PMMngeModule
         ' 1. here TEMPPATH takes fixed value destined as "/TEMP"
         ' 2. NOT implemented now.
 
-        TempPath = StartupPath & "\TEMP"
+        TempPath = StartupPath & "\Temp"
         If TempLoad = True Then
             Form1.ShowMsg(vbCrLf)
             LoadPath = TempPath
@@ -338,8 +338,8 @@ Partial Module PMMngeModule
         Dim myStr2 As String
         Dim ss As String = "ok"
         Dim tmpPath As String = StartupPath & "\Temp"
-        ' The third Shell argument waits for mkdir to finish before anything is written to Temp.
-        If My.Computer.FileSystem.DirectoryExists(tmpPath) = False Then Shell("CMD.exe /C mkdir " & Chr(34) & tmpPath & Chr(34), AppWinStyle.Hide, True)
+        ' Temp must exist before anything is written to it.
+        If My.Computer.FileSystem.DirectoryExists(tmpPath) = False Then My.Computer.FileSystem.CreateDirectory(tmpPath)
         If TempSave = True Then
 
             myStr2 = tmpPath
@@ -587,9 +587,8 @@ Partial Module PMMngeModule
 
                 Form1.InitTreePanel()
                 Form1.RefreshPanel()
-                ' "del /q" on a folder removes the files inside it without prompting and leaves
-                ' the folder itself.
-                Shell("CMD.exe /C del/q " & Chr(34) & StartupPath & "\Temp" & Chr(34), AppWinStyle.Hide, True)
+                ' Removes the files inside Temp without prompting and leaves the folder itself.
+                For Each tempFile As String In IO.Directory.GetFiles(StartupPath & "\Temp") : IO.File.Delete(tempFile) : Next
 
             Else
                 Form1.ShowMsg(vbCrLf & "The last unit can NOT be deleted .")
@@ -644,7 +643,7 @@ Partial Module PMMngeModule
                 Form1.InitTreePanel()
                 Form1.RefreshPanel()
                 ' clear "TEMP" folder, MUST be del this folder before leaving this application.
-                Shell("CMD.exe /C del/q " & Chr(34) & StartupPath & "\Temp" & Chr(34), AppWinStyle.Hide, True)
+                For Each tempFile As String In IO.Directory.GetFiles(StartupPath & "\Temp") : IO.File.Delete(tempFile) : Next
 
             Else
                 Form1.ShowMsg(vbCrLf & "The last application can NOT be deleted .")

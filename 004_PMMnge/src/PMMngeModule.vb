@@ -128,6 +128,7 @@ Partial Module PMMngeModule
     Public PMPtnRateCfgName As String = "PMPtnRate.cfg"
     Public PMPtnSimuCfgName As String = "PMPtnSimu.cfg"
 
+#If False Then
     Public Structure Unit_Str   ' Structure for unit
         Dim NumMdl As Integer                   ' Number of models 
         Dim NumMdlAssessed As Integer   ' Number of models assessed 
@@ -160,6 +161,7 @@ Partial Module PMMngeModule
 
         Dim MdlPara() As MdlStr ' Structure for model models parameter
     End Structure
+#End If
     Public Units(100) As Unit_Str
     Public UnitDesc() As String = {"Unit name", _
         "Unit Desc (no comma)", _
