@@ -281,7 +281,7 @@ Partial Public Class MngrCCP
 
 
             'see if process STUP
-            dOne = ObjValue(0)
+            dOne = If(ObjValue Is Nothing, sOne, ObjValue(0))
             ' Above 0.01 means starting and below 0.01 means started. Only a value equal to 0.01
             ' reports shutdown or standby.
             If dOne > 0.01 Then

@@ -266,7 +266,7 @@ Partial Module PMMngeModule
 
         Try
 
-            Dim mySplit() As String = Split(sourcePath, "\")
+            Dim mySplit() As String = Split(sourcePath.Replace("/", "\"), "\")
             Dim i As Integer
             Dim sourceAppPath As String
             sourceAppPath = mySplit(0)
@@ -308,7 +308,7 @@ Partial Module PMMngeModule
             Dim files As ReadOnlyCollection(Of String) = My.Computer.FileSystem.GetDirectories(sourceAppPath)
 
             For Each srcAppPath As String In files
-                mySplit = Split(srcAppPath, "\")
+                mySplit = Split(srcAppPath.Replace("/", "\"), "\")
                 projCfgName = appPath & "\" & mySplit(UBound(mySplit)) & "\MDL"
 
                 ' MDL is created for every application folder, even when the source has no MDL

@@ -501,8 +501,8 @@ Partial Module PMMngeModule
                         ' Passing False replaces the whole file rather than appending to it.
                         My.Computer.FileSystem.WriteAllText(PrjPath & "\NormalValue.data", oneline, False)
                         Form1.ShowMsg("  New NormalValue.data file overwrite. ")
-                        ' Opens the saved file for review without waiting for the editor to close.
-                        Shell("notepad.exe """ & PrjPath & "\NormalValue.data""", AppWinStyle.NormalFocus)
+                        ' Shows the saved file for review.
+                        Form1.ShowMsg(oneline)
                     End If
                 Case 1 'From average of interval between high and low limits at initiation
                     Form1.ShowMsg(" Set emulation from average of high and low limits")

@@ -6,7 +6,7 @@ Public Class Emulation
     ''' </summary>
     Private Sub CheckedListBox1_SelectedIndexChanged(sender As Object, e As EventArgs) Handles CheckedListBox1.SelectedIndexChanged
         Dim idx As Integer = CheckedListBox1.SelectedIndex
-        For Each itm In CheckedListBox1.CheckedIndices
+        For Each itm In New Collections.ArrayList(CheckedListBox1.CheckedIndices)
             CheckedListBox1.SetItemChecked(itm, False)
         Next
         CheckedListBox1.SetItemChecked(idx, True)

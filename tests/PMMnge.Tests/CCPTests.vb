@@ -1,0 +1,207 @@
+Imports System.Reflection
+
+' The Central Control Platform, Set Emulation and the Online, System and Help menus, on the NewPrj
+' template in a temp WormBox/Bin with the RTDB stand-in on a free loopback port. The sibling
+' programs are stood in by scripts that note how they were started.
+Public Class CCPTests
+    Implements IDisposable
+
+    Private ReadOnly Dir As String = Path.Combine(Path.GetTempPath(), "pmccp" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Bin As String = Path.Combine(Dir, "WormBox", "Bin")
+    Private ReadOnly Srv As New RTDBServer.Server()
+    Private ReadOnly f As Form1 = PMMnge.My.MyProject.Forms.Form1
+
+    Public Sub New()
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NewPrj"), Path.Combine(Bin, "NewPrj"))
+        StartupPath = Bin
+        For Each exe In {"PMMngrDeploy", "PMMngrValidate", "PMMngrCmdStart", "GallenexUpdate"}
+            File.WriteAllText(Path.Combine(Bin, exe & ".exe"), "#!/bin/sh" & vbLf & "echo ""$0 $@"" >> " & Dir & "/ran" & vbLf)
+            Process.Start("chmod", "+x " & Path.Combine(Bin, exe & ".exe")).WaitForExit()
+        Next
+        f.Show()
+        Application.DoEvents()
+        ' The project's server setting points at the stand-in.
+        Srv.Start(0, 0)
+        GALLENEXSvrIP = "127.0.0.1"
+        GALLENEXSvrPort = Srv.TcpPort
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        PMMnge.My.MyProject.Forms.MngrCCP = Nothing
+        f.Close()
+        Srv.Stop()
+        Directory.Delete(Dir, True)
+    End Sub
+
+    Private Sub Tag(name As String, value As Object)
+        Srv.Tags.SetValue(name, value, Now)
+    End Sub
+
+    Private Shared Function Run(o As Object, name As String) As Object
+        Return o.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(o, {o, EventArgs.Empty})
+    End Function
+
+    ' The template saved as project P1 (SavePrj refuses the name NewPrj).
+    Private Sub NameP1()
+        PrjName = "P1" : PrjCfgName = "P1.PMprj" : PrjPath = Path.Combine(Dir, "P1")
+        Directory.CreateDirectory(PrjPath)
+    End Sub
+
+    ' The lines the stand-in scripts wrote, once there are n.
+    Private Function Ran(n As Integer) As String()
+        For i = 1 To 100
+            If File.Exists(Dir & "/ran") AndAlso File.ReadAllLines(Dir & "/ran").Length >= n Then Exit For
+            Threading.Thread.Sleep(100)
+        Next
+        Return File.ReadAllLines(Dir & "/ran")
+    End Function
+
+    ' The template as project P1 on the stand-in's port, whose application has two inputs (every
+    ' model column and IN/OUT line doubled).
+    Private Function MakeP1() As String
+        Dim p As String = Path.Combine(Dir, "P1")
+        Directory.CreateDirectory(p)
+        For Each src In Directory.GetFiles(Path.Combine(Bin, "NewPrj"))
+            Dim t = File.ReadAllText(src).Replace("PRJNAME=NewPrj", "PRJNAME=P1").Replace("_NO=1", "_NO=2").Replace("PORT=2006", "PORT=" & Srv.TcpPort)
+            t = Text.RegularExpressions.Regex.Replace(t, "(?m)^(IN|OUT)1=([^\r]*)", "$&" & vbCrLf & "${1}2=$2")
+            If src.EndsWith(".mdl") Then t = Text.RegularExpressions.Regex.Replace(t, "(?m),([^,\r]*)\r$", ",$1,$1" & vbCr)
+            File.WriteAllText(Path.Combine(p, Path.GetFileName(src).Replace("NewPrj", "P1")), t)
+        Next
+        Return Path.Combine(p, "P1.PMprj")
+    End Function
+
+    <Fact>
+    Public Sub CentralControlPlatformShowsRefreshesSwitchesAndDownloads()
+        Using New Answers(MakeP1(), "Yes", "Yes")
+            f.OpenToolStripMenuItem.PerformClick()
+            f.TreeView1Folder.SelectedNode = f.TreeView1Folder.Nodes(0).Nodes(0)
+            f.AddToolStripMenuItem.PerformClick()
+            f.TreeView1Folder.SelectedNode = f.TreeView1Folder.Nodes(0)
+            f.AddToolStripMenuItem.PerformClick()
+        End Using
+        Units(0).MdlPara(0).RocUpLmt(1) = 7
+        Tag("NewUnit1\NewApp1_STATUS.PV", 2)
+        Tag("NewUnit1\NewApp1_ALMIND.HH", 12.5)
+
+        Dim c As New MngrCCP
+        c.Show()
+        Application.DoEvents()
+        Assert.Equal("P1", c.Label25_PrjName.Text)
+        Assert.Equal("DB Points: 2", c.Label28_DbPtNum.Text)
+        Assert.Equal("(A) NewApp1", c.ComboBox4_App.Items(0))
+        Assert.Equal("Alarm", c.labelPtnSts.Text)
+        Assert.Equal("Elapsed time (minutes): 12.5", c.Label22_ElapsedTime.Text)
+        Assert.Equal("Process STUP status: Starting ...", c.Label9_STUPsts.Text)
+
+        Tag("NewUnit1\NewApp1_ALMIND.HH", 0)
+        Run(c, "Timer1_Tick")
+        Assert.Equal("Process STUP status: Started", c.Label9_STUPsts.Text)
+
+        c.ComboBox3_Input.SelectedIndex = 1
+        Assert.Equal("7", c.DataGridView2_input.Item(1, 0).Value)
+        ' The new application's tags are missing: the panel goes on past the elapsed time.
+        c.ComboBox4_App.SelectedIndex = 1
+        Assert.Equal("Elapsed time (minutes): -999", c.Label22_ElapsedTime.Text)
+        Assert.Equal("Process Inputs: 1", c.Label21_OutNum.Text)
+        c.ComboBox1_unit.SelectedIndex = 1
+        Assert.StartsWith("Application: NewUnit2_", c.Label9_AppTitle.Text)
+
+        c.ComboBox1_unit.SelectedIndex = 0
+        c.DataGridView2_input.Item(1, 0).Value = "8"
+        c.Button1_download.PerformClick()
+        Assert.Contains(",ROC,F,8,", File.ReadAllText(Path.Combine(PrjPath, "PMDataCollect.cfg")))
+        Assert.EndsWith("PMMngrDeploy.exe " & PrjPath & "\P1.PMprj", Ran(1)(0))
+        c.Close()
+    End Sub
+
+    <Fact>
+    Public Sub ReadDataGridViewInputTakesBackWhatFreshInputParaShows()
+        Dim c As New MngrCCP
+        With Units(0).MdlPara(0)
+            .EnableROC(0) = "T" : .RocUpLmt(0) = 1.5 : .RocDwnLmt(0) = -2 : .RocDuration(0) = 3
+            .EngHiLmt(0) = 100 : .EngLoLmt(0) = -5 : .EnableOprLmt(0) = "E" : .EnableStandardization(0) = "T"
+            .OprHiLmt(0) = 80 : .OprLoLmt(0) = 10 : .OptVal(0) = 44 : .DelayTime(0) = 2 : .AlfaLP(0) = 0.25
+            .AlfaHP(0) = 0.5 : .WmaTime(0) = 6 : .MaxWmaWeight(0) = 0.9 : .MinWmaWeight(0) = 0.1
+        End With
+        c.GetType().GetMethod("FreshInputPara", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, Nothing)
+        Dim m As Object = Units(0).MdlPara(0)
+        For Each fi In m.GetType().GetFields()
+            If TypeOf fi.GetValue(m) Is Array Then Array.Clear(fi.GetValue(m), 0, fi.GetValue(m).Length)
+        Next
+        Dim readBack = c.GetType().GetMethod("ReadDataGridViewInput", BindingFlags.NonPublic Or BindingFlags.Instance)
+        readBack.Invoke(c, Nothing)
+        With Units(0).MdlPara(0)
+            Assert.Equal({"T", "E", "T"}, {.EnableROC(0), .EnableOprLmt(0), .EnableStandardization(0)})
+            Assert.Equal({1.5, -2, 3, 100, -5, 80, 10, 44, 2, 0.25, 0.5, 6, 0.9, 0.1}, {.RocUpLmt(0), .RocDwnLmt(0), .RocDuration(0), .EngHiLmt(0), .EngLoLmt(0), .OprHiLmt(0), .OprLoLmt(0), .OptVal(0), .DelayTime(0), .AlfaLP(0), .AlfaHP(0), .WmaTime(0), .MaxWmaWeight(0), .MinWmaWeight(0)})
+        End With
+        c.DataGridView2_input.Item(3, 1).Value = "N" : c.DataGridView2_input.Item(0, 2).Value = "Y"
+        readBack.Invoke(c, Nothing)
+        Assert.Equal({"T", "F"}, {Units(0).MdlPara(0).EnableOprLmt(0), Units(0).MdlPara(0).EnableStandardization(0)})
+        c.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SetEmulationFromEachSource()
+        Dim d As New Emulation
+        d.Show()
+        d.TextBox1_GallenexPerct.Text = "10"
+        Tag("Preprocessing Tag Name", 200)
+        d.CheckedListBox1.SetSelected(0, True)
+        Using New Answers("Yes")
+            d.Button1.PerformClick()
+        End Using
+        Assert.Equal({220.0, 180.0}, {Units(0).MdlPara(0).SimuAmp(0), Units(0).MdlPara(0).SimuAmpLo(0)})
+        Assert.Contains("Preprocessing Tag Name,200", File.ReadAllText(Path.Combine(PrjPath, "NormalValue.data")))
+
+        Units(0).MdlPara(0).OprHiLmt(0) = 80 : Units(0).MdlPara(0).OprLoLmt(0) = 20
+        d.CheckedListBox1.SetSelected(1, True)
+        d.Button1.PerformClick()
+        Assert.Equal({55.0, 45.0}, {Units(0).MdlPara(0).SimuAmp(0), Units(0).MdlPara(0).SimuAmpLo(0)})
+
+        File.WriteAllText(Path.Combine(PrjPath, "NormalValue.data"), "Tagname,NormalValue" & vbCrLf & "Preprocessing Tag Name,-50" & vbCrLf)
+        d.CheckedListBox1.SetSelected(2, True)
+        d.Button1.PerformClick()
+        Assert.Equal({-45.0, -55.0}, {Units(0).MdlPara(0).SimuAmp(0), Units(0).MdlPara(0).SimuAmpLo(0)})
+        Assert.Equal({2}, d.CheckedListBox1.CheckedIndices.Cast(Of Integer))
+        d.Close()
+    End Sub
+
+    <Fact>
+    Public Sub OnlineSystemAndHelpMenus()
+        GALLENEXSvrIP = "0.0.0.0"
+        f.InitMainContentPanel()
+        Assert.False(f.OnlineToolStripMenuItem1.Enabled Or f.WBServerToolStripMenuItem.Enabled)
+        GALLENEXSvrIP = Net.Dns.GetHostEntry(Net.Dns.GetHostName()).AddressList(0).ToString()
+        f.InitMainContentPanel()
+        Assert.True(f.OnlineToolStripMenuItem1.Enabled And f.WBServerToolStripMenuItem.Enabled)
+        GALLENEXSvrIP = "127.0.0.1"
+
+        NameP1()
+        f.DeployStripMenuItem3.PerformClick()
+        Assert.True(File.Exists(Path.Combine(PrjPath, "PMPtnRate.cfg")))
+        f.ValidationToolStripMenuItem.PerformClick()
+        f.WBServerStatusToolStripMenuItem.PerformClick()
+        f.LicenseManagementToolStripMenuItem.PerformClick()
+        Dim lines = Ran(4)
+        Assert.Equal(4, lines.Length)
+        For Each exe In {"PMMngrDeploy.exe " & PrjPath & "\P1.PMprj", "PMMngrValidate.exe " & PrjPath & "\P1.PMprj", "PMMngrCmdStart.exe", "GallenexUpdate.exe"}
+            Assert.Contains(lines, Function(l) l.TrimEnd().EndsWith(exe))
+        Next
+
+        Tag("X.PV", 1)
+        f.RTDBStatusToolStripMenuItem1.PerformClick()
+        Assert.Contains("RTDB is running. DB Points: 1", f.TextBox2_Msg.Text)
+
+        File.WriteAllText(Path.Combine(Bin, "PMPtnEngine.cfg"), "PRJNAME=D")
+        Directory.CreateDirectory(Path.Combine(Dir, "WormBox", "APP", "U1_A1", "MDL"))
+        File.WriteAllText(Path.Combine(Dir, "WormBox", "APP", "U1_A1", "MDL", "U1_A1.mdl"), "m")
+        Using a As New Answers(Path.Combine(Dir, "B1.PMprj"), "Yes")
+            f.BackupToolStripMenuItem.PerformClick()
+            f.AboutToolStripMenuItem.PerformClick()
+            Assert.Equal(0, a.Left)
+        End Using
+        Assert.Equal("PRJNAME=D", File.ReadAllText(Path.Combine(Dir, "B1", "PMPtnEngine.cfg")))
+        Assert.Equal("m", File.ReadAllText(Path.Combine(Dir, "B1", "APP", "U1_A1", "MDL", "U1_A1.mdl")))
+        Assert.StartsWith("PRJNAME=B1", File.ReadAllText(Path.Combine(Dir, "B1", "B1.PMprj")))
+    End Sub
+End Class
