@@ -273,6 +273,21 @@ Partial Public Class Form1
             ReDim Units(SelectedUnit).MdlPara(SelectedApp).RocUpLmt(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
             ReDim Units(SelectedUnit).MdlPara(SelectedApp).TagIn(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
             ReDim Units(SelectedUnit).MdlPara(SelectedApp).WmaTime(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).AlmHigh(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).AlmLow(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).AlmHiEffective(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).AlmLowEffective(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).PreAlmHigh(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).PreAlmLow(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara1(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara2(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara3(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara4(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara5(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara6(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara7(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara8(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
+            ReDim Units(SelectedUnit).MdlPara(SelectedApp).sparePara9(Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
 
             ' This loop is bounded by NumOut, not NumInput. It relies on the equality set at the
             ' start of this method.
@@ -295,6 +310,9 @@ Partial Public Class Form1
                 Units(SelectedUnit).MdlPara(SelectedApp).RocDwnLmt(i) = -999999
                 Units(SelectedUnit).MdlPara(SelectedApp).RocUpLmt(i) = 999999
                 Units(SelectedUnit).MdlPara(SelectedApp).WmaTime(i) = 0
+                Units(SelectedUnit).MdlPara(SelectedApp).AlmHigh(i) = 0.001
+                Units(SelectedUnit).MdlPara(SelectedApp).AlmLow(i) = -0.001
+                PreAlmLimitCalc(SelectedUnit, SelectedApp, i)
 
             Next
 

@@ -79,18 +79,20 @@ Public Class Form1Tests
             f.OpenToolStripMenuItem.PerformClick()
         End Using
         Assert.Equal("P1", f.DataGridView1("Col_Val", 0).Value)
-        Pick(0, 0, 1)
-        Assert.Equal("Engineering high limit", f.DataGridView1("Col_Desc", 7).Value)
-        Edit(7, "500")
         Pick(0, 0, 0)
         Dim sheet = f.ReoSheet.CurrentWorksheet
         sheet(2, 1) = 61
         sheet(3, 1) = 2
+        sheet(1, 2) = "U1\NEW.PV"
         Invoke("ReoSheet_Enter")
+        Pick(0, 0, 1)
+        Assert.Equal("Engineering high limit", f.DataGridView1("Col_Desc", 7).Value)
+        Edit(7, "500")
         f.SaveToolStripMenuItem.PerformClick()
         Dim dir1 As String = Path.GetDirectoryName(prj)
         Assert.Contains("LIMIT,500,", File.ReadAllText(Path.Combine(dir1, "PMDataCollect.cfg")))
-        Assert.Contains("X Means,61" & vbCrLf & "X Weights,2", File.ReadAllText(Path.Combine(dir1, "NewUnit1_NewApp1.mdl")))
+        Assert.Contains("X Means,61,50" & vbCrLf & "X Weights,2,1", File.ReadAllText(Path.Combine(dir1, "NewUnit1_NewApp1.mdl")))
+        Assert.Contains("INPUT_NO=2", File.ReadAllText(Path.Combine(dir1, "PMDataCollect.cfg")))
 
         Using New Answers(Path.Combine(Dir, "P2.PMprj"))
             f.SaveAsToolStripMenuItem.PerformClick()
