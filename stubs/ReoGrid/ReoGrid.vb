@@ -62,14 +62,8 @@ Namespace unvell.ReoGrid
         End Property
     End Class
 
+    ' A cell or a range of cells: Cells(r, c) and Ranges("A1:B2") both hand out its Style.
     Public Class Cell
-        Public ReadOnly Property Style As CellStyle
-        Friend Sub New(s As CellStyle)
-            Style = s
-        End Sub
-    End Class
-
-    Public Class RangeRef
         Public ReadOnly Property Style As CellStyle
         Friend Sub New(s As CellStyle)
             Style = s
@@ -120,12 +114,12 @@ Namespace unvell.ReoGrid
         End Property
 
         ''' <summary>A range such as "A1:CV200".</summary>
-        Public ReadOnly Property Ranges(address As String) As RangeRef
+        Public ReadOnly Property Ranges(address As String) As Cell
             Get
                 Dim parts = address.Split(":"c)
                 Dim a = ParseCell(parts(0))
                 Dim b = ParseCell(parts(parts.Length - 1))
-                Return New RangeRef(New CellStyle(Me, a(0), a(1), Math.Min(b(0), RowCount - 1), Math.Min(b(1), ColumnCount - 1)))
+                Return New Cell(New CellStyle(Me, a(0), a(1), Math.Min(b(0), RowCount - 1), Math.Min(b(1), ColumnCount - 1)))
             End Get
         End Property
 
