@@ -110,13 +110,8 @@ Partial Public Class Form1
         End Try
     End Function
 
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles Me.Load
-        NewPrj()
-        InitTreePanel()
-        RefreshPanel()
-    End Sub
-
-    Private Sub NewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NewToolStripMenuItem.Click
+    ' The window opens on a new project, as File > New makes one.
+    Private Sub NewToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles Me.Load, NewToolStripMenuItem.Click
         NewPrj()
         InitTreePanel()
         RefreshPanel()
@@ -153,16 +148,9 @@ Partial Public Class Form1
         Me.Close()
     End Sub
 
-    ''' <summary>
-    ''' Empties StartupPath\Temp, where removing and pasting items save the project for the reload.
-    ''' </summary>
     Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
-            If Directory.Exists(StartupPath & "\Temp") Then
-                For Each tempFile As String In Directory.GetFiles(StartupPath & "\Temp")
-                    File.Delete(tempFile)
-                Next
-            End If
+            ClearTempFolder()
         Catch ex As Exception
         End Try
     End Sub

@@ -587,8 +587,7 @@ Partial Module PMMngeModule
 
                 Form1.InitTreePanel()
                 Form1.RefreshPanel()
-                ' Removes the files inside Temp without prompting and leaves the folder itself.
-                For Each tempFile As String In IO.Directory.GetFiles(StartupPath & "\Temp") : IO.File.Delete(tempFile) : Next
+                ClearTempFolder()
 
             Else
                 Form1.ShowMsg(vbCrLf & "The last unit can NOT be deleted .")
@@ -643,7 +642,7 @@ Partial Module PMMngeModule
                 Form1.InitTreePanel()
                 Form1.RefreshPanel()
                 ' clear "TEMP" folder, MUST be del this folder before leaving this application.
-                For Each tempFile As String In IO.Directory.GetFiles(StartupPath & "\Temp") : IO.File.Delete(tempFile) : Next
+                ClearTempFolder()
 
             Else
                 Form1.ShowMsg(vbCrLf & "The last application can NOT be deleted .")

@@ -225,21 +225,28 @@ Partial Module PMMngeModule
             SavePrj(PrjPath, PrjCfgName, PrjName, True)
             Thread.Sleep(500)
             LoadPrj(True)
-            If Directory.Exists(StartupPath & "\Temp") Then
-                For Each tempFile As String In Directory.GetFiles(StartupPath & "\Temp")
-                    ' Each delete fails on its own, so one locked file does not stop the rest or
-                    ' reach the outer Catch.
-                    Try
-                        File.Delete(tempFile)
-                    Catch
-                    End Try
-                Next
-            End If
+            ClearTempFolder()
         Catch ex As Exception
             ' Any failure in the steps above, including a model name without an underscore, ends
             ' here.
             MsgBox(ex.Message & vbNewLine & vbNewLine & "Critical Error ! Program will END. ", MsgBoxStyle.Critical, "Remove APP Function")
         End Try
+    End Sub
+    ''' <summary>
+    ''' Empties StartupPath\Temp, where removing and pasting items save the project for the reload,
+    ''' and leaves the folder itself.
+    ''' </summary>
+    Sub ClearTempFolder()
+        If Directory.Exists(StartupPath & "\Temp") Then
+            For Each tempFile As String In Directory.GetFiles(StartupPath & "\Temp")
+                ' Each delete fails on its own, so one locked file does not stop the rest or
+                ' reach the caller's Catch.
+                Try
+                    File.Delete(tempFile)
+                Catch
+                End Try
+            Next
+        End If
     End Sub
     ''' <summary>
     ''' Builds the real-time and historian tag lists for every active unit, then blanks duplicates.
