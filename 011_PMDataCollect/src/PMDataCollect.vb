@@ -117,18 +117,10 @@ L1:
 
                     For i = 0 To MdlInput(MdlNo).NumOut - 1
                         inNo = MdlInput(MdlNo).OutMatchIn(i)
-                        If connectionMode = 0 Then
-                            For k = MaxHistoryNum - 1 To 1 Step -1
-                                MdlInput(MdlNo).ValueRaw(inNo, k) = MdlInput(MdlNo).ValueRaw(inNo, k - 1)
-                            Next
-                            MdlInput(MdlNo).ValueRaw(inNo, 0) = CDbl(webDataArray(scanPoint, catcount + i))
-                        End If
+                        If connectionMode = 0 Then PushHistory(MdlInput(MdlNo).ValueRaw, inNo, CDbl(webDataArray(scanPoint, catcount + i)))
 
                         ProcessVal = LpWmaHpProcess(MdlNo, inNo, RocProcess(MdlNo, inNo))
-                        For k = MaxHistoryNum - 1 To 1 Step -1
-                            MdlInput(MdlNo).ValueProcessed(inNo, k) = MdlInput(MdlNo).ValueProcessed(inNo, k - 1)
-                        Next
-                        MdlInput(MdlNo).ValueProcessed(inNo, 0) = ProcessVal
+                        PushHistory(MdlInput(MdlNo).ValueProcessed, inNo, ProcessVal)
 
                         MdlInput(MdlNo).RawValueOut(i) = MdlInput(MdlNo).ValueRaw(inNo, 0)
                         MdlInput(MdlNo).ValueOut(i) = If(MdlInput(MdlNo).EnableOprLmt(inNo) = "E", ExponentProcess(ProcessVal, MdlNo, inNo), ProcessVal)
@@ -172,6 +164,14 @@ L1:
 
         PMDll.WriteMsgFile(MsgFileName, msgStr)
         msgStr = ""
+    End Sub
+
+    ' Moves the history of one input back by one place and puts newVal first.
+    Private Shared Sub PushHistory(ByVal history(,) As Double, ByVal inNo As Integer, ByVal newVal As Double)
+        For k = MaxHistoryNum - 1 To 1 Step -1
+            history(inNo, k) = history(inNo, k - 1)
+        Next
+        history(inNo, 0) = newVal
     End Sub
 
     Protected Overrides Sub OnStart(ByVal args() As String)
