@@ -36,8 +36,7 @@ Namespace unvell.ReoGrid
                 Return sheet.back(r0, c0)
             End Get
             Set(value As System.Drawing.Color)
-                For r = r0 To r1 : For c = c0 To c1 : sheet.back(r, c) = value : Next : Next
-                sheet.Changed()
+                Fill(sheet.back, value)
             End Set
         End Property
 
@@ -46,8 +45,7 @@ Namespace unvell.ReoGrid
                 Return sheet.bold(r0, c0)
             End Get
             Set(value As Boolean)
-                For r = r0 To r1 : For c = c0 To c1 : sheet.bold(r, c) = value : Next : Next
-                sheet.Changed()
+                Fill(sheet.bold, value)
             End Set
         End Property
 
@@ -56,10 +54,15 @@ Namespace unvell.ReoGrid
                 Return sheet.align(r0, c0)
             End Get
             Set(value As ReoGridHorAlign)
-                For r = r0 To r1 : For c = c0 To c1 : sheet.align(r, c) = value : Next : Next
-                sheet.Changed()
+                Fill(sheet.align, value)
             End Set
         End Property
+
+        ' Writes value into every cell of the range in one of the sheet's style arrays.
+        Private Sub Fill(Of T)(cells(,) As T, value As T)
+            For r = r0 To r1 : For c = c0 To c1 : cells(r, c) = value : Next : Next
+            sheet.Changed()
+        End Sub
     End Class
 
     ' A cell or a range of cells: Cells(r, c) and Ranges("A1:B2") both hand out its Style.
@@ -159,6 +162,7 @@ Namespace unvell.ReoGrid
         Inherits UserControl
 
         Private ReadOnly view As New DataGridView()
+        Private boldFont As System.Drawing.Font
         Private WithEvents sheet As New Worksheet()
 
         Public ReadOnly Property CurrentWorksheet As Worksheet
@@ -198,7 +202,10 @@ Namespace unvell.ReoGrid
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Return
             Dim bc = sheet.back(e.RowIndex, e.ColumnIndex)
             If Not bc.IsEmpty Then e.CellStyle.BackColor = bc
-            If sheet.bold(e.RowIndex, e.ColumnIndex) Then e.CellStyle.Font = New System.Drawing.Font(view.Font, System.Drawing.FontStyle.Bold)
+            If sheet.bold(e.RowIndex, e.ColumnIndex) Then
+                If boldFont Is Nothing Then boldFont = New System.Drawing.Font(view.Font, System.Drawing.FontStyle.Bold)
+                e.CellStyle.Font = boldFont
+            End If
             If sheet.align(e.RowIndex, e.ColumnIndex) = ReoGridHorAlign.Center Then e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
         End Sub
 
