@@ -9,6 +9,9 @@ Friend Class Answers
     Private WithEvents Tick As New Timer With {.Interval = 100, .Enabled = True}
 
     Public Sub New(ParamArray texts() As String)
+        ' Mono's file dialog opens on the Desktop folder when the folder it used last (a deleted
+        ' test folder of an earlier run) is gone, and stops on a message box if that is missing too.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         For Each t In texts
             Queue.Enqueue(t)
         Next
