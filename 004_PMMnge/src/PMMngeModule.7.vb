@@ -419,15 +419,18 @@ Partial Module PMMngeModule
 
 
         If Form1.CreateNewFolder = True Then
+            ' The cfg files take their PRJNAME from PrjName, so it holds the new name while saving.
+            ' The current project keeps the new path and name only after a full save, so a failed
+            ' Save As keeps the old project.
+            Dim oldPrjName As String = PrjName
+            PrjName = newPrjName
             Ret = SavePrj(newPrjPath, newPrjCfgName, newPrjName, False)
-            ' The current project switches to the new path and name only after a full save, so a
-            ' failed Save As keeps the old project.
             If Ret = "ok" Then
                 PrjPath = newPrjPath
-                PrjName = newPrjName
                 PrjCfgName = newPrjCfgName
                 bRet = True
             Else
+                PrjName = oldPrjName
                 bRet = False
             End If
         Else

@@ -100,6 +100,13 @@ Public Class Form1Tests
         Assert.Contains("PRJNAME=P2", File.ReadAllText(Path.Combine(Dir, "P2", "P2.PMprj")))
         Assert.Contains("X Means,61", File.ReadAllText(Path.Combine(Dir, "P2", "NewUnit1_NewApp1.mdl")))
         Assert.Equal(Path.Combine(Dir, "P2"), PrjPath)
+        For Each cfg In {"PMPtnEngine", "PMPtnExpert", "PMPtnRate", "PMPtnSimu"}
+            Assert.Contains("PRJNAME=P2" & vbCrLf, File.ReadAllText(Path.Combine(Dir, "P2", cfg & ".cfg")))
+        Next
+        Using New Answers(Path.Combine(Dir, "P2", "P2.PMprj"))
+            f.OpenToolStripMenuItem.PerformClick()
+        End Using
+        Assert.Equal("P2", f.DataGridView1("Col_Val", 0).Value)
     End Sub
 
     <Fact>
