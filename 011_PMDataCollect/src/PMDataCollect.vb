@@ -78,7 +78,7 @@ L1:
             Exit Sub
         End If
 
-        ' A changed endpoint makes the first connect return False; the next call connects.
+        ' A changed endpoint makes the first connect return False; the next call connects to it.
         If pauseProcessing Then pauseProcessing = Not ConnectWebService()
 
         If Not pauseProcessing And TimerCounter Mod scanCycleNum = 0 Then

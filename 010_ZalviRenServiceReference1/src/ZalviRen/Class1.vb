@@ -95,14 +95,14 @@ Public Class Class1
     End Function
 
     ''' <summary>
-    ''' The new client takes its endpoint from the configuration. Returns False only if the
-    ''' constructor throws.
+    ''' The new client takes its endpoint from the configuration loaded at start, with the address
+    ''' set by UpdateEndPointAddress once there is one. Returns False only if the constructor throws.
     ''' </summary>
     Public Function ResetDbCommServiceClient() As Boolean
         Dim stToReturn As Boolean = False
         Try
             DbCommClient = Nothing
-            DbCommClient = New ServiceReference1.DbCommServicePortTypeClient
+            DbCommClient = If(endPointAddress = "", New ServiceReference1.DbCommServicePortTypeClient, New ServiceReference1.DbCommServicePortTypeClient("DbCommService", endPointAddress))
 
             stToReturn = True
         Catch ex As Exception
@@ -339,8 +339,9 @@ Public Class Class1
 
     ''' <summary>
     ''' svrIP and svrPort name the database server passed in the request; the service endpoint
-    ''' itself comes from the configuration. A session is created only when the handle is 0. With a
-    ''' session open, it closes that session and returns False, so the caller must call again.
+    ''' itself is the one ResetDbCommServiceClient builds. A session is created only when the handle
+    ''' is 0. With a session open, it closes that session and returns False, so the caller must call
+    ''' again.
     ''' </summary>
     Public Function ConnectWebService(ByVal svrIP As String, ByVal svrPort As Integer, ByVal webServicePort As Integer) As Boolean
         Dim stToReturn As Boolean = False
