@@ -13,7 +13,6 @@ Partial Public Class MngrCCP
         Dim EnableOprLmt As String
         Dim EnableEng As String
         Dim EnableStandardization As String
-        Dim EnableMLR As String
 
         Try
             ' Rows 0, 1, 2, 4 and 6 hold data. Rows 3 and 5 only carry captions for the row
@@ -43,26 +42,12 @@ Partial Public Class MngrCCP
             DataGridView2_input.Item(0, 1).Style.BackColor = Color.Gainsboro
             EnableOprLmt = Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOprLmt(CurrentVarNo)
             EnableStandardization = Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableStandardization(CurrentVarNo)
-            ' Column 3 of row 1 shows a code built from two flags. With EnableOprLmt "E" it is "E"
-            ' when standardization is "T", else "S". For "T", "F" or any other value it is "L"
-            ' when standardization is "T", else "N". EnableEng is "Y" only for "T".
-            Select Case EnableOprLmt
-                Case "F"
-                    EnableEng = "N"
-                    EnableMLR = IIf(EnableStandardization = "T", "L", "N")
-                Case "T"
-                    EnableEng = "Y"
-                    EnableMLR = IIf(EnableStandardization = "T", "L", "N")
-                Case "E"
-                    EnableEng = "N"
-                    EnableMLR = IIf(EnableStandardization = "T", "E", "S")
-                Case Else
-                    EnableEng = "N"
-                    EnableMLR = IIf(EnableStandardization = "T", "L", "N")
-            End Select
+            ' Column 3 of row 1 shows the standardization letter (N, L, E or S) that the loader, the
+            ' application panel and the saver keep. EnableEng is "Y" only for EnableOprLmt "T".
+            EnableEng = IIf(EnableOprLmt = "T", "Y", "N")
             DataGridView2_input.Item(1, 1).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).EngHiLmt(CurrentVarNo).ToString, 8)
             DataGridView2_input.Item(2, 1).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).EngLoLmt(CurrentVarNo).ToString, 8)
-            DataGridView2_input.Item(3, 1).Value = EnableMLR
+            DataGridView2_input.Item(3, 1).Value = EnableStandardization
 
             'Operating Range
             DataGridView2_input.Item(0, 2).Value = EnableEng

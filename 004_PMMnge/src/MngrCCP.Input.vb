@@ -25,21 +25,14 @@ Partial Public Class MngrCCP
             .EngLoLmt(CurrentVarNo) = DataGridView2_input.Item(2, 1).Value
             EnableMLR = UCase(DataGridView2_input.Item(3, 1).Value)
             EnableEng = UCase(DataGridView2_input.Item(0, 2).Value)
-            ' FreshInputPara shows "E"/"S" for EnableOprLmt "E" and "L"/"N" otherwise ("E" and "L"
-            ' with standardization "T"), and "Y" in row 2 only for EnableOprLmt "T". A flag the
-            ' grid does not change keeps its stored value.
-            Select Case EnableMLR
-                Case "E", "S"
-                    .EnableOprLmt(CurrentVarNo) = "E"
-                Case Else
-                    If EnableEng = "Y" Then
-                        .EnableOprLmt(CurrentVarNo) = "T"
-                    ElseIf .EnableOprLmt(CurrentVarNo) = "T" Or .EnableOprLmt(CurrentVarNo) = "E" Then
-                        .EnableOprLmt(CurrentVarNo) = "F"
-                    End If
-            End Select
-            If (EnableMLR = "E" Or EnableMLR = "L") <> (.EnableStandardization(CurrentVarNo) = "T") Then
-                .EnableStandardization(CurrentVarNo) = IIf(EnableMLR = "E" Or EnableMLR = "L", "T", "F")
+            ' Row 1 shows the standardization letter: any entry other than L, E or S is stored as
+            ' "N", as in the application panel. Row 2 shows "Y" only for EnableOprLmt "T"; a flag
+            ' the grid does not change keeps its stored value.
+            .EnableStandardization(CurrentVarNo) = IIf(EnableMLR <> "L" And EnableMLR <> "E" And EnableMLR <> "S", "N", EnableMLR)
+            If EnableEng = "Y" Then
+                .EnableOprLmt(CurrentVarNo) = "T"
+            ElseIf .EnableOprLmt(CurrentVarNo) = "T" Then
+                .EnableOprLmt(CurrentVarNo) = "F"
             End If
             .OprHiLmt(CurrentVarNo) = DataGridView2_input.Item(1, 2).Value
             .OprLoLmt(CurrentVarNo) = DataGridView2_input.Item(2, 2).Value

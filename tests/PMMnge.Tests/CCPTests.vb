@@ -119,11 +119,12 @@ Public Class CCPTests
         Dim c As New MngrCCP
         With Units(0).MdlPara(0)
             .EnableROC(0) = "T" : .RocUpLmt(0) = 1.5 : .RocDwnLmt(0) = -2 : .RocDuration(0) = 3
-            .EngHiLmt(0) = 100 : .EngLoLmt(0) = -5 : .EnableOprLmt(0) = "E" : .EnableStandardization(0) = "T"
+            .EngHiLmt(0) = 100 : .EngLoLmt(0) = -5 : .EnableOprLmt(0) = "T" : .EnableStandardization(0) = "E"
             .OprHiLmt(0) = 80 : .OprLoLmt(0) = 10 : .OptVal(0) = 44 : .DelayTime(0) = 2 : .AlfaLP(0) = 0.25
             .AlfaHP(0) = 0.5 : .WmaTime(0) = 6 : .MaxWmaWeight(0) = 0.9 : .MinWmaWeight(0) = 0.1
         End With
         c.GetType().GetMethod("FreshInputPara", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(c, Nothing)
+        Assert.Equal("E", c.DataGridView2_input.Item(3, 1).Value)
         Dim m As Object = Units(0).MdlPara(0)
         For Each fi In m.GetType().GetFields()
             If TypeOf fi.GetValue(m) Is Array Then Array.Clear(fi.GetValue(m), 0, fi.GetValue(m).Length)
@@ -131,12 +132,12 @@ Public Class CCPTests
         Dim readBack = c.GetType().GetMethod("ReadDataGridViewInput", BindingFlags.NonPublic Or BindingFlags.Instance)
         readBack.Invoke(c, Nothing)
         With Units(0).MdlPara(0)
-            Assert.Equal({"T", "E", "T"}, {.EnableROC(0), .EnableOprLmt(0), .EnableStandardization(0)})
+            Assert.Equal({"T", "T", "E"}, {.EnableROC(0), .EnableOprLmt(0), .EnableStandardization(0)})
             Assert.Equal({1.5, -2, 3, 100, -5, 80, 10, 44, 2, 0.25, 0.5, 6, 0.9, 0.1}, {.RocUpLmt(0), .RocDwnLmt(0), .RocDuration(0), .EngHiLmt(0), .EngLoLmt(0), .OprHiLmt(0), .OprLoLmt(0), .OptVal(0), .DelayTime(0), .AlfaLP(0), .AlfaHP(0), .WmaTime(0), .MaxWmaWeight(0), .MinWmaWeight(0)})
         End With
-        c.DataGridView2_input.Item(3, 1).Value = "N" : c.DataGridView2_input.Item(0, 2).Value = "Y"
+        c.DataGridView2_input.Item(3, 1).Value = "L" : c.DataGridView2_input.Item(0, 2).Value = "N"
         readBack.Invoke(c, Nothing)
-        Assert.Equal({"T", "F"}, {Units(0).MdlPara(0).EnableOprLmt(0), Units(0).MdlPara(0).EnableStandardization(0)})
+        Assert.Equal({"F", "L"}, {Units(0).MdlPara(0).EnableOprLmt(0), Units(0).MdlPara(0).EnableStandardization(0)})
         c.Dispose()
     End Sub
 
