@@ -6,7 +6,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ValidationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ValidationToolStripMenuItem.Click
         ShowMsg(vbCrLf + "Validating project " & PrjPath & "\" & PrjCfgName & " ...")
-        Shell("""" & StartupPath & "\PMMngrValidate.exe"" """ & PrjPath & "\" & PrjCfgName & """", AppWinStyle.NormalFocus)
+        Shell("""" & IO.Path.Combine(StartupPath, "PMMngrValidate.exe") & """ """ & IO.Path.Combine(PrjPath, PrjCfgName) & """", AppWinStyle.NormalFocus)
     End Sub
 
     ''' <summary>
@@ -16,7 +16,7 @@ Partial Public Class Form1
     Private Sub DeployStripMenuItem3_Click(sender As Object, e As EventArgs) Handles DeployStripMenuItem3.Click
         ShowMsg(vbCrLf + "Deploying project ...")
         If SavePrj(PrjPath, PrjCfgName, PrjName, False) = "ok" Then
-            Shell("""" & StartupPath & "\PMMngrDeploy.exe"" """ & PrjPath & "\" & PrjCfgName & """", AppWinStyle.NormalFocus)
+            Shell("""" & IO.Path.Combine(StartupPath, "PMMngrDeploy.exe") & """ """ & IO.Path.Combine(PrjPath, PrjCfgName) & """", AppWinStyle.NormalFocus)
         Else
             ShowMsg("  Project NOT deployed. ")
         End If
@@ -59,7 +59,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub WBServerStatusToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles WBServerStatusToolStripMenuItem.Click
         ShowMsg(vbCrLf + "Starting WB server status ...")
-        Shell("""" & StartupPath & "\PMMngrCmdStart.exe""", AppWinStyle.NormalFocus)
+        Shell("""" & IO.Path.Combine(StartupPath, "PMMngrCmdStart.exe") & """", AppWinStyle.NormalFocus)
     End Sub
 
     ''' <summary>
@@ -67,7 +67,7 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub LicenseManagementToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles LicenseManagementToolStripMenuItem.Click
         ShowMsg(vbCrLf + "Starting license management ...")
-        Shell("""" & StartupPath & "\GallenexUpdate.exe""", AppWinStyle.NormalFocus)
+        Shell("""" & IO.Path.Combine(StartupPath, "GallenexUpdate.exe") & """", AppWinStyle.NormalFocus)
     End Sub
 
     Private Sub AboutToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles AboutToolStripMenuItem.Click

@@ -406,16 +406,16 @@ Partial Public Class MngrCCP
             ' exit, so the form is blocked until then. The tool gets the config file path as one
             ' quoted argument.
             If SavePrj(PrjPath, PrjCfgName, PrjName, False) = "ok" Then
-                Shell("""" & StartupPath & "\PMMngrDeploy.exe"" """ & PrjPath & "\" & PrjCfgName & """", AppWinStyle.NormalFocus, True)
+                Shell("""" & IO.Path.Combine(StartupPath, "PMMngrDeploy.exe") & """ """ & IO.Path.Combine(PrjPath, PrjCfgName) & """", AppWinStyle.NormalFocus, True)
             Else
-                MsgBox("New parameters download FAILED !" + vbNewLine + """" + StartupPath + "\PMMngrDeploy.exe"" """ + PrjPath + "\" + PrjCfgName + """", vbInformation, "GALLENEX CCP")
+                MsgBox("New parameters download FAILED !" + vbNewLine + """" + IO.Path.Combine(StartupPath, "PMMngrDeploy.exe") + """ """ + IO.Path.Combine(PrjPath, PrjCfgName) + """", vbInformation, "GALLENEX CCP")
                 ' Restart and leave here so the final Timer1.Start is not reached on this path.
                 Timer1.Start()
                 Exit Sub
             End If
 
         Catch ex As Exception
-            MsgBox("New parameters download FAILED !" + vbNewLine + """" + StartupPath + "\PMMngrDeploy.exe"" """ + PrjPath + "\" + PrjCfgName + """", vbInformation, "GALLENEX CCP")
+            MsgBox("New parameters download FAILED !" + vbNewLine + """" + IO.Path.Combine(StartupPath, "PMMngrDeploy.exe") + """ """ + IO.Path.Combine(PrjPath, PrjCfgName) + """", vbInformation, "GALLENEX CCP")
         End Try
         Timer1.Start()
     End Sub

@@ -1,8 +1,9 @@
 Imports System.Reflection
 
 ' The Central Control Platform, Set Emulation and the Online, System and Help menus, on the NewPrj
-' template in a temp WormBox/Bin with the RTDB stand-in on a free loopback port. The sibling
-' programs are stood in by scripts that note how they were started.
+' template in a temp copy of the build's WormBox/Bin with the RTDB stand-in on a free loopback
+' port. The copy leaves out the five service exes, so a deploy restarts no service; the programs
+' PMMnge starts are the real ones in the copy, seen on the Xvfb display through xdotool.
 Public Class CCPTests
     Implements IDisposable
 
@@ -12,12 +13,15 @@ Public Class CCPTests
     Private ReadOnly f As Form1 = PMMnge.My.MyProject.Forms.Form1
 
     Public Sub New()
-        My.Computer.FileSystem.CopyDirectory(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "NewPrj"), Path.Combine(Bin, "NewPrj"))
-        StartupPath = Bin
-        For Each exe In {"PMMngrDeploy", "PMMngrValidate", "PMMngrCmdStart", "GallenexUpdate"}
-            File.WriteAllText(Path.Combine(Bin, exe & ".exe"), "#!/bin/sh" & vbLf & "echo ""$0 $@"" >> " & Dir & "/ran" & vbLf)
-            Process.Start("chmod", "+x " & Path.Combine(Bin, exe & ".exe")).WaitForExit()
+        Dim built As String = AppDomain.CurrentDomain.BaseDirectory
+        Do Until Directory.Exists(Path.Combine(built, "WormBox", "Bin"))
+            built = Path.GetDirectoryName(built.TrimEnd("/"c))
+        Loop
+        My.Computer.FileSystem.CopyDirectory(Path.Combine(built, "WormBox", "Bin"), Bin)
+        For Each svc In {"PMDataCollect", "PMPtnEngine", "PMPtnExpert", "PMPtnRate", "PMPtnSimu"}
+            File.Delete(Path.Combine(Bin, svc & ".exe"))
         Next
+        StartupPath = Bin
         f.Show()
         Application.DoEvents()
         ' The project's server setting points at the stand-in.
@@ -30,6 +34,9 @@ Public Class CCPTests
         PMMnge.My.MyProject.Forms.MngrCCP = Nothing
         f.Close()
         Srv.Stop()
+        For Each p In Process.GetProcesses()
+            If CmdLine(p).Contains(Dir) Then p.Kill()
+        Next
         Directory.Delete(Dir, True)
     End Sub
 
@@ -47,14 +54,48 @@ Public Class CCPTests
         Directory.CreateDirectory(PrjPath)
     End Sub
 
-    ' The lines the stand-in scripts wrote, once there are n.
-    Private Function Ran(n As Integer) As String()
-        For i = 1 To 100
-            If File.Exists(Dir & "/ran") AndAlso File.ReadAllLines(Dir & "/ran").Length >= n Then Exit For
-            Threading.Thread.Sleep(100)
-        Next
-        Return File.ReadAllLines(Dir & "/ran")
+    Private Shared Function CmdLine(p As Process) As String
+        Try
+            Return File.ReadAllText("/proc/" & p.Id & "/cmdline").Replace(vbNullChar, " ")
+        Catch ex As Exception
+            Return ""
+        End Try
     End Function
+
+    Private Shared Function Xdo(args As String) As String()
+        Using p As Process = Process.Start(New ProcessStartInfo("xdotool", args) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            Dim out As String = p.StandardOutput.ReadToEnd()
+            p.WaitForExit()
+            Return out.Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
+        End Using
+    End Function
+
+    ' The program started from the Bin copy as exe, once it has its X window, a window titled
+    ' title is up, and it is still alive two seconds later.
+    Private Function CameUp(exe As String, title As String) As Process
+        For i = 1 To 300
+            For Each p In Process.GetProcesses()
+                If CmdLine(p).Contains(Path.Combine(Bin, exe)) AndAlso Xdo("search --pid " & p.Id).Length > 0 AndAlso Xdo("search --name ""^" & title & "$""").Length > 0 Then
+                    Threading.Thread.Sleep(2000)
+                    If Directory.Exists("/proc/" & p.Id) Then Return p
+                End If
+            Next
+            Threading.Thread.Sleep(200)
+        Next
+        Throw New Xunit.Sdk.XunitException(exe & " did not come up")
+    End Function
+
+    ' Presses Start Deployment in the deploy tool's form (1167 x 695; Button1_Start at 449,665,
+    ' 249 x 30), waits until its last cfg file has landed in the deploy root's Bin, then ends it.
+    Private Sub Deploy(p As Process)
+        Dim w = Xdo("search --name ""^PM Manager$""").First(Function(id) String.Join(" ", Xdo("getwindowgeometry " & id)).Contains("1167x695"))
+        Xdo("mousemove --window " & w & " 573 680 click 1")
+        For i = 1 To 150
+            If File.Exists(Path.Combine(Bin, "PMPtnSimu.cfg")) AndAlso File.ReadAllText(Path.Combine(Bin, "PMPtnSimu.cfg")) = File.ReadAllText(Path.Combine(PrjPath, "PMPtnSimu.cfg")) Then Exit For
+            Threading.Thread.Sleep(200)
+        Next
+        p.Kill()
+    End Sub
 
     ' The template as project P1 on the stand-in's port, whose application has two inputs (every
     ' model column and IN/OUT line doubled).
@@ -108,9 +149,11 @@ Public Class CCPTests
 
         c.ComboBox1_unit.SelectedIndex = 0
         c.DataGridView2_input.Item(1, 0).Value = "8"
+        ' Download waits for the deploy tool to exit.
+        Dim deploying = Threading.Tasks.Task.Run(Sub() Deploy(CameUp("PMMngrDeploy.exe", "PM Manager")))
         c.Button1_download.PerformClick()
-        Assert.Contains(",ROC,F,8,", File.ReadAllText(Path.Combine(PrjPath, "PMDataCollect.cfg")))
-        Assert.EndsWith("PMMngrDeploy.exe " & PrjPath & "\P1.PMprj", Ran(1)(0))
+        deploying.Wait()
+        Assert.Contains(",ROC,F,8,", File.ReadAllText(Path.Combine(Bin, "PMDataCollect.cfg")))
         c.Close()
     End Sub
 
@@ -179,15 +222,17 @@ Public Class CCPTests
 
         NameP1()
         f.DeployStripMenuItem3.PerformClick()
-        Assert.True(File.Exists(Path.Combine(PrjPath, "PMPtnRate.cfg")))
+        Deploy(CameUp("PMMngrDeploy.exe", "PM Manager"))
+        Assert.Equal(File.ReadAllText(Path.Combine(PrjPath, "PMPtnRate.cfg")), File.ReadAllText(Path.Combine(Bin, "PMPtnRate.cfg")))
         f.ValidationToolStripMenuItem.PerformClick()
+        Dim validate = CameUp("PMMngrValidate.exe", "PM Manager")
+        Assert.Contains(Path.Combine(PrjPath, "P1.PMprj"), CmdLine(validate))
+        validate.Kill()
+        ' The service window needs the cfg files that the deploy put beside it.
         f.WBServerStatusToolStripMenuItem.PerformClick()
+        CameUp("PMMngrCmdStart.exe", "PM Manager ").Kill()
         f.LicenseManagementToolStripMenuItem.PerformClick()
-        Dim lines = Ran(4)
-        Assert.Equal(4, lines.Length)
-        For Each exe In {"PMMngrDeploy.exe " & PrjPath & "\P1.PMprj", "PMMngrValidate.exe " & PrjPath & "\P1.PMprj", "PMMngrCmdStart.exe", "GallenexUpdate.exe"}
-            Assert.Contains(lines, Function(l) l.TrimEnd().EndsWith(exe))
-        Next
+        CameUp("GallenexUpdate.exe", "Gallenex License Update").Kill()
 
         Tag("X.PV", 1)
         f.RTDBStatusToolStripMenuItem1.PerformClick()
