@@ -163,6 +163,7 @@ Namespace unvell.ReoGrid
 
         Private ReadOnly view As New DataGridView()
         Private boldFont As System.Drawing.Font
+        Private editing As Boolean
         Private WithEvents sheet As New Worksheet()
 
         Public ReadOnly Property CurrentWorksheet As Worksheet
@@ -195,6 +196,8 @@ Namespace unvell.ReoGrid
             AddHandler view.CellValueNeeded, Sub(s, e) e.Value = sheet(e.RowIndex, e.ColumnIndex)
             AddHandler view.CellValuePushed, Sub(s, e) sheet(e.RowIndex, e.ColumnIndex) = e.Value
             AddHandler view.CellFormatting, AddressOf FormatCell
+            AddHandler view.CellBeginEdit, Sub(s, e) editing = True
+            AddHandler view.CellEndEdit, Sub(s, e) editing = False
             Controls.Add(view)
         End Sub
 
@@ -211,6 +214,12 @@ Namespace unvell.ReoGrid
 
         Private Sub sheet_ContentChanged() Handles sheet.ContentChanged
             view.Invalidate()
+        End Sub
+
+        ' Under Mono, removing the inner view's edit box at a commit selects the next control and
+        ' enters this control again although the focus never left it: that Enter is not passed on.
+        Protected Overrides Sub OnEnter(e As EventArgs)
+            If Not editing Then MyBase.OnEnter(e)
         End Sub
 
         Protected Overrides Sub OnVisibleChanged(e As EventArgs)
