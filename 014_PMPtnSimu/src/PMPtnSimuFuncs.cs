@@ -106,9 +106,9 @@ namespace PMPtnSimu
 			// Advances the phase by the share of one period that the interval covers. Example:
 			// phase 0, interval 20000, period 80000 gives 90.
 			double calcPhase = currentPhase + intervalTimer * 360d / periodSine;
-			// Any result above 360 or below 0 restarts at 0 rather than wrapping, so the part past
-			// 360 is dropped; exactly 360 is kept.
-			return Conversions.ToDouble(Interaction.IIf(calcPhase > 360d | calcPhase < 0d, 0, calcPhase));
+			// Any result above 360 or below 0 wraps into [0, 360), so the part past 360 is kept;
+			// exactly 360 is kept.
+			return Conversions.ToDouble(Interaction.IIf(calcPhase > 360d | calcPhase < 0d, (calcPhase % 360d + 360d) % 360d, calcPhase));
 		}
 
 		public static void CheckEFC21Connect()

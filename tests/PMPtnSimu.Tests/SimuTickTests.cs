@@ -43,6 +43,10 @@ public class SimuTickTests : IDisposable
 		Assert.Equal(30d, (double)((object[])ReadTag())[0], 4);
 		PMPtnSimu.PMPtnSimu.SimuTick();
 		Assert.Equal(20d, (double)((object[])ReadTag())[0], 4);
+		// Three more steps of 90 take the phase past 360 to 90 again, so the sine goes on at 30.
+		for (int tick = 0; tick < 3; tick++)
+			PMPtnSimu.PMPtnSimu.SimuTick();
+		Assert.Equal(30d, (double)((object[])ReadTag())[0], 4);
 	}
 
 	[Fact]
