@@ -196,10 +196,10 @@ Public Class Form1
         Dim i As Integer
         Dim j As Integer
         Dim k As Integer
-        Dim downLoadSymbol As String
-        Dim upLoadSymbol As String
-        Dim simuSymbol As String
-        Dim measureSymbol As String
+        Dim ipLine As String
+        Dim portLine As String
+        Dim debugLine As String
+        Dim modelLine As String
 
         M = 0
         Try
@@ -213,37 +213,37 @@ Public Class Form1
             SimuEnable = False
 
             ' Find the server IP address
-            For Each downLoadSymbol In AllLine
-                If Microsoft.VisualBasic.Left(downLoadSymbol, 14) = "REMOTESERVERIP" Then
-                    SubLine = Split(downLoadSymbol, "=")
+            For Each ipLine In AllLine
+                If Microsoft.VisualBasic.Left(ipLine, 14) = "REMOTESERVERIP" Then
+                    SubLine = Split(ipLine, "=")
                     SvrIP = SubLine(1)
                     Exit For
                 End If
             Next
             ' Find the server Port
-            For Each upLoadSymbol In AllLine
-                If Microsoft.VisualBasic.Left(upLoadSymbol, 16) = "REMOTESERVERPORT" Then
-                    SubLine = Split(upLoadSymbol, "=")
+            For Each portLine In AllLine
+                If Microsoft.VisualBasic.Left(portLine, 16) = "REMOTESERVERPORT" Then
+                    SubLine = Split(portLine, "=")
                     SvrPort = CLng(SubLine(1))
                     Exit For
                 End If
             Next
 
-            For Each simuSymbol In AllLine
-                If Microsoft.VisualBasic.Left(simuSymbol, 6) = "DEBUG=" Then
-                    SubLine = Split(simuSymbol, "=")
+            For Each debugLine In AllLine
+                If Microsoft.VisualBasic.Left(debugLine, 6) = "DEBUG=" Then
+                    SubLine = Split(debugLine, "=")
                     ' Only "T" (in any case) enables simulation mode. Any other value means actual
                     ' mode.
                     SimuEnable = IIf(SubLine(1) = "T", True, False)
                     Exit For
                 End If
             Next
-            For Each measureSymbol In AllLine
+            For Each modelLine In AllLine
                 ' The unit name is the text before the first "_", but the app is matched on the
                 ' whole value. For example, "NAME=U1_Feed" selects unit "U1" and app "U1_Feed". If
                 ' no app matches, M stays 0 and the next SCAN_RATE throws.
-                If Microsoft.VisualBasic.Left(measureSymbol, 5) = "NAME=" Then
-                    SubLine = Split(measureSymbol, "=")
+                If Microsoft.VisualBasic.Left(modelLine, 5) = "NAME=" Then
+                    SubLine = Split(modelLine, "=")
                     SubSubLine = Split(SubLine(1), "_")
                     For i = 0 To NumUnits - 1
                         If Units(i).Name = SubSubLine(0) Then
@@ -257,8 +257,8 @@ Public Class Form1
                             Exit For
                         End If
                     Next
-                ElseIf Microsoft.VisualBasic.Left(measureSymbol, Interval) = "SCAN_RATE=" Then
-                    SubLine = Split(measureSymbol, "=")
+                ElseIf Microsoft.VisualBasic.Left(modelLine, Interval) = "SCAN_RATE=" Then
+                    SubLine = Split(modelLine, "=")
                     Units(U - 1).Mdl(M - 1).Scan = Interval * CInt(SubLine(1))
                     U = 0
                     M = 0
