@@ -28,8 +28,8 @@ Public Class Form1
         Threading.Thread.Sleep(200)
 
         Dim idx As Integer
-        Dim CfgString, ListDir(), tmpStr() As String
-        Dim aa As ReadOnlyCollection(Of String)
+        Dim CfgString, CfgLines(), tmpStr() As String
+        Dim appDirs As ReadOnlyCollection(Of String)
 
         Try
 
@@ -37,10 +37,10 @@ Public Class Form1
             CfgString = My.Computer.FileSystem.ReadAllText(SourceEngineCfgFile)
 
             'Get the ProjetName
-            ListDir = Split(CfgString, vbCrLf)
+            CfgLines = Split(CfgString, vbCrLf)
             ' Only the text between the first and second "=" on the first CRLF-terminated line
             ' becomes the project name. A line without "=" throws here, and the Catch reports it.
-            tmpStr = Split(ListDir(0), "=")
+            tmpStr = Split(CfgLines(0), "=")
             ProjectName = tmpStr(1)
 
             TextBox2_Msg.Text = TextBox2_Msg.Text + "  Completed .. 10%" + vbCrLf
@@ -91,13 +91,13 @@ Public Class Form1
             Threading.Thread.Sleep(1000)
             Application.DoEvents()
 
-            aa = My.Computer.FileSystem.GetDirectories(SourcePrjRootPath + "\APP")
+            appDirs = My.Computer.FileSystem.GetDirectories(SourcePrjRootPath + "\APP")
 
-            For idx = 0 To aa.Count - 1
+            For idx = 0 To appDirs.Count - 1
                 ' APP subfolders without an Mdl folder copy nothing but still advance the progress
                 ' count.
-                If My.Computer.FileSystem.DirectoryExists(aa.Item(idx) + "\MDL") Then
-                    For Each MdlFile As String In My.Computer.FileSystem.GetFiles(aa.Item(idx) + "\MDL")
+                If My.Computer.FileSystem.DirectoryExists(appDirs.Item(idx) + "\MDL") Then
+                    For Each MdlFile As String In My.Computer.FileSystem.GetFiles(appDirs.Item(idx) + "\MDL")
                         ' All Mdl files go into one flat folder with overwrite on. A file name
                         ' that appears in several APP folders ends up as the copy from the last
                         ' folder read.
@@ -107,7 +107,7 @@ Public Class Form1
 
                 ' Progress runs from 41% toward 98%. With 5 APP folders, idx 0 gives 41 and idx 4
                 ' gives 41 + 57*4/6 = 79. The count+1 divisor keeps it below the fixed 99% line.
-                TextBox2_Msg.Text = TextBox2_Msg.Text + "  Completed .. " + CInt(41 + 0.57 * 100 * idx / (aa.Count + 1)).ToString + "%" + vbCrLf
+                TextBox2_Msg.Text = TextBox2_Msg.Text + "  Completed .. " + CInt(41 + 0.57 * 100 * idx / (appDirs.Count + 1)).ToString + "%" + vbCrLf
                 TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                 TextBox2_Msg.ScrollToCaret()
 
