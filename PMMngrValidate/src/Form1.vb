@@ -463,7 +463,7 @@ Public Class Form1
         Dim complete50 As Boolean = False
         Dim complete75 As Boolean = False
         Dim complete100 As Boolean = False
-        Dim ReadTagRealTimeFromDB99 As Boolean = True
+        Dim allTagsOk As Boolean = True
         '------------------------------------------------------------------------------------------
         TextBox2_Msg.Text = TextBox2_Msg.Text & "  Current value check completed 1% .." & vbCrLf
         TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
@@ -479,13 +479,13 @@ Public Class Form1
                     TextBox2_Msg.Text = TextBox2_Msg.Text & "Validation FAILED on tag : " & tagName(i) & vbCrLf
                     TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                     TextBox2_Msg.ScrollToCaret()
-                    ReadTagRealTimeFromDB99 = False
+                    allTagsOk = False
                 End If
             Catch ex As Exception
                 TextBox2_Msg.Text = TextBox2_Msg.Text & "Validation FAILED on tag : " & tagName(i) & vbCrLf
                 TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                 TextBox2_Msg.ScrollToCaret()
-                ReadTagRealTimeFromDB99 = False
+                allTagsOk = False
             End Try
             '------------------------------------------------------------------------------------------
             completePercent = 100 * (i + 1) / numTag
@@ -525,7 +525,7 @@ Public Class Form1
             End Select
             System.Windows.Forms.Application.DoEvents()
         Next i
-        Return ReadTagRealTimeFromDB99
+        Return allTagsOk
     End Function
 
     ''' <summary>
@@ -545,7 +545,7 @@ Public Class Form1
         Dim complete50 As Boolean = False
         Dim complete75 As Boolean = False
         Dim complete100 As Boolean = False
-        Dim ReadTagHisFromDB99 As Boolean = True
+        Dim allTagsOk As Boolean = True
         '------------------------------------------------------------------------------------------
         TextBox2_Msg.Text = TextBox2_Msg.Text & "  Historian value check completed 1% .." & vbCrLf
         TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
@@ -564,13 +564,13 @@ Public Class Form1
                     TextBox2_Msg.Text = TextBox2_Msg.Text & "Validation FAILED on historical type tag : " & tagName(i) & vbCrLf
                     TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                     TextBox2_Msg.ScrollToCaret()
-                    ReadTagHisFromDB99 = False
+                    allTagsOk = False
                 End If
             Catch ex As Exception
                 TextBox2_Msg.Text = TextBox2_Msg.Text & "Validation FAILED on historical type tag : " & tagName(i) & vbCrLf
                 TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                 TextBox2_Msg.ScrollToCaret()
-                ReadTagHisFromDB99 = False
+                allTagsOk = False
             End Try
             '------------------------------------------------------------------------------------------
             completePercent = 100 * (i + 1) / numTag
@@ -608,7 +608,7 @@ Public Class Form1
             End Select
             System.Windows.Forms.Application.DoEvents()
         Next i
-        Return ReadTagHisFromDB99
+        Return allTagsOk
     End Function
 
     ''' <summary>
