@@ -100,7 +100,7 @@ Public Class PMPtnEngine
         End If
 
         ' The counter wraps to 0 after 99999999, so it never overflows.
-        If TimerCounter >= 99999999 Then TimerCounter = 0 Else TimerCounter += 1
+        If TimerCounter >= MaxTimerCount Then TimerCounter = 0 Else TimerCounter += 1
 
         If FirstRun Then
             ' BaseDirectory ends with "\", so the last array element is empty. For example,

@@ -90,7 +90,7 @@ ErrorHandler:
         Dim kApp As Integer
         Dim IApps As Integer
         ' Wraps to 0 after 99999999 so the counter stays bounded.
-        TimerCounter = CType(IIf(TimerCounter >= 99999999, 0, TimerCounter + 1), Long)
+        TimerCounter = CType(IIf(TimerCounter >= MaxTimerCount, 0, TimerCounter + 1), Long)
         Dim RetnStc As PMLib32.PMLib.PMReturn_Struct
         If FirstRun Then
             ' Drops the last two path elements. BaseDirectory ends in a backslash, so the last
@@ -282,7 +282,7 @@ Jumpout:
 
         EventLog1.WriteEntry("PMPtnExpert Service event log ready.")
         ' Replaces the designer's 20000 ms interval, and the timer already runs before OnStart.
-        Timer1.Interval = 1000
+        Timer1.Interval = TimerInterval
         Timer1.Enabled = True
 
     End Sub

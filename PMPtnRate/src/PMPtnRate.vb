@@ -110,7 +110,7 @@ Public Class PMPtnRate
         ' The counter wraps to 0 after 99999999. Since 99999999 Mod 6 is 3, the tick at 0 runs the
         ' scoring pass only four ticks after the one at 99999996, not six. The count is taken
         ' before the first-run check, so the setup tick uses one count too.
-        PMPtnRateFuncs.TimerCounter = If(PMPtnRateFuncs.TimerCounter >= 99999999, 0, PMPtnRateFuncs.TimerCounter + 1)
+        PMPtnRateFuncs.TimerCounter = If(PMPtnRateFuncs.TimerCounter >= PMPtnRateFuncs.MaxTimerCount, 0, PMPtnRateFuncs.TimerCounter + 1)
 
         'PreSet system initialization
         'It is performed at the first time timer is triggered.
@@ -161,9 +161,9 @@ Public Class PMPtnRate
                 ' other count skips the rest of this cycle until the next tick.
                 Select Case PMPtnRateFuncs.EFC21ConnectCount
                     Case Is = 0
-                    Case Is > 5000
+                    Case Is > PMPtnRateFuncs.MaxConnectTry
                         'No too many reRead for a long time.
-                        PMPtnRateFuncs.EFC21ConnectCount = 5001
+                        PMPtnRateFuncs.EFC21ConnectCount = PMPtnRateFuncs.MaxConnectTry + 1
                         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "Error: DB server re-connect times reach max limit!")
                         End
                     Case Else
@@ -231,9 +231,9 @@ Public Class PMPtnRate
                 PMPtnRateFuncs.CheckEFC21Connect()
                 Select Case PMPtnRateFuncs.EFC21ConnectCount
                     Case Is = 0
-                    Case Is > 5000
+                    Case Is > PMPtnRateFuncs.MaxConnectTry
                         'No too many reRead for a long time.
-                        PMPtnRateFuncs.EFC21ConnectCount = 5001
+                        PMPtnRateFuncs.EFC21ConnectCount = PMPtnRateFuncs.MaxConnectTry + 1
                         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "Error: DB server re-connect times reach max limit!")
                         End
                     Case Else
@@ -322,7 +322,7 @@ Timer1_Elapsed_Error:
 
         ' This replaces the 20000 ms set in InitializeComponent. The timer runs from construction,
         ' not from OnStart.
-        Timer1.Interval = 10000
+        Timer1.Interval = PMPtnRateFuncs.TimerInterval
         Timer1.Enabled = True
         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "waiting for timer start...." & vbCrLf)
 
