@@ -424,18 +424,14 @@ Module PMPtnExpertFuncs
         Dim WriteStr As String = ""
         Try
 
-            'issue 8568
             If My.Computer.FileSystem.FileExists(WriteFileName) Then
                 msgStr = msgStr & "The receriver service has NOT used write-buffer data file : " & WriteFileName & ". It'll be overwritten." & vbCrLf
             End If
-            'end issue 8568
-            'issue 8627
             If My.Computer.FileSystem.FileExists(writeOnceFileName) Then
                 msgStr = msgStr & "The receriver service has NOT used and deleted writeOnce-buffer data file : " & writeOnceFileName & vbCrLf
                 GoTo endCreateWriteBuffer4Engine
             End If
 
-            'end issue 8627            
 
             If Not firstCreateWritebufferFileFlag Then
 
@@ -1057,7 +1053,6 @@ PtnInit_error_1:
                 msgStr = msgStr &
                     "Model CFG file date/time is initialized by " &
                     Mdls(j + NumApp).CfgDate & vbCrLf
-                'end issue 8544
 
                 ReadMdlCfg(j + NumApp)
 
