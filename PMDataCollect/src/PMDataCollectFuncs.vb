@@ -348,10 +348,9 @@ Module PMDataCollectFuncs
     ''' </summary>
     Public Function CreateAllReadbufferFile4Services() As Boolean
         CreateAllReadbufferFile4Services = False
-        Dim allFileName As String = binPath
         ' numOfFiles must match the length of this list, and fileContent(i) pairs with
         ' filename(i).
-        Dim filename() As String = {allFileName & "Read_BufferDataFileOfEngine.tmp"}
+        Dim filename() As String = {binPath & "Read_BufferDataFileOfEngine.tmp"}
         Dim numOfFiles As Integer = 1
         Dim incount As Integer
         Dim fileContent(3) As String
@@ -783,7 +782,6 @@ Module PMDataCollectFuncs
         Dim RangeHP As Double
         Dim ReturnValue As Double = PV
         Dim InterVal As Double
-        Dim Beyond As Double
         Dim HiLmt As Double
         Dim LoLmt As Double
         Dim Slope As Double = 0.1
@@ -839,8 +837,7 @@ Module PMDataCollectFuncs
             ' Only a PV strictly past an inflection point is replaced. A PV equal to HiLmt2 or
             ' LoLmt2, or anywhere between them, comes back unchanged. Example: PV 95 gives 222 *
             ' 26 * 1.2^26, about 6.6e5, times ExpValue 90, about 5.9e7, added to HiLmt2.
-            Beyond = IIf(PV > HiLmt2, HiLmt2 + InterVal, IIf(PV < LoLmt2, LoLmt2 - InterVal, PV))
-            ReturnValue = Beyond
+            ReturnValue = IIf(PV > HiLmt2, HiLmt2 + InterVal, IIf(PV < LoLmt2, LoLmt2 - InterVal, PV))
 
         Catch ex As Exception
             msgStr &= "ERROR: exponentprocess function has exception error." & vbCrLf & MdlInput(MdlNumber).NameMdl & "   / Tag name = " & MdlInput(MdlNumber).TagIn(InputNumber) & vbCrLf & "PV, Hi limit, Low limit, Range, Hi inflection, Low inflection = " & CStr(PV) & " , " & CStr(HiLmt) & " , " & CStr(LoLmt) & " , " & CStr(Range) & " , " & CStr(HiLmt2) & " , " & CStr(LoLmt2) & vbCrLf
@@ -1050,7 +1047,6 @@ L0:
         Dim Buffer As String
         Dim cfgFilePartString As String
         Dim CfgDataArray() As String
-        Dim EnterNameTmp As String
         Dim EnterValueTmp As String
         Dim fileNames() As String
         Dim eachFile As String
@@ -1278,8 +1274,7 @@ L0:
                 ' must come before IN1 and OUT1, because they size the arrays those keys fill.
                 While Buffer <> ""
 
-                    EnterNameTmp = CfgDataArray(0)
-                    Select Case EnterNameTmp
+                    Select Case CfgDataArray(0)
 
                         Case "NAME"
 

@@ -288,7 +288,6 @@ Module PMPtnExpertFuncs
     ''' 2; otherwise any status of 1 gives 1. A running status other than 2 always gives 3.
     ''' </summary>
     Public Function SetMdlSts(Num As Integer) As Boolean
-        Dim bStatOK As Boolean = False
         Dim bPre_Alert As Boolean = False
         Dim bAlertSts As Boolean = False
 
@@ -321,9 +320,7 @@ Module PMPtnExpertFuncs
             End Select
 
            
-            bStatOK = True
-
-            SetMdlSts = bStatOK
+            SetMdlSts = True
         Catch ex As Exception
             msgStr = msgStr & "Error: SetMdlSts function failed: No." & (Num + 1) & " Name=" & Mdls(Num).NameMdl & vbCrLf
         End Try
@@ -463,12 +460,10 @@ Module PMPtnExpertFuncs
                     Me_Data = Me_Data & "," & Mdls(numLoop).MdlSts.ToString
 
                 Next
-                Dim newStrData As String
-                newStrData = Replace(Me_Data, ",", "", 1, 1)
 
                 ' The header and value lines must hold the same count in the same order. Values
                 ' carry five decimals.
-                WriteStr = DimStr & vbCrLf & newStrData & vbCrLf & "NONE" & vbCrLf & vbCrLf
+                WriteStr = DimStr & vbCrLf & Replace(Me_Data, ",", "", 1, 1) & vbCrLf & "NONE" & vbCrLf & vbCrLf
                 My.Computer.FileSystem.WriteAllText(WriteFileName, WriteStr, False, System.Text.Encoding.UTF8)
 
             Else
@@ -496,10 +491,8 @@ Module PMPtnExpertFuncs
 
                 Next
 
-                Dim newStrData As String
-                newStrData = Replace(Me_Data, ",", "", 1, 1)
 
-                WriteStr = DimStr & vbCrLf & newStrData & vbCrLf & "NONE" & vbCrLf & vbCrLf
+                WriteStr = DimStr & vbCrLf & Replace(Me_Data, ",", "", 1, 1) & vbCrLf & "NONE" & vbCrLf & vbCrLf
                 My.Computer.FileSystem.WriteAllText(writeOnceFileName, WriteStr, False, System.Text.Encoding.UTF8)
 
             End If
@@ -529,11 +522,8 @@ endCreateWriteBuffer4Engine:
                 GoTo endReadBufferFileFromEngine_1
             End If
 
-            Dim newString As String
-            newString = My.Computer.FileSystem.ReadAllText(readBufferFileName, System.Text.Encoding.UTF8)
-
             Dim ContentStr(), runningStr() As String
-            ContentStr = Split(newString, vbCrLf)
+            ContentStr = Split(My.Computer.FileSystem.ReadAllText(readBufferFileName, System.Text.Encoding.UTF8), vbCrLf)
             'needs two lines to describe one Mdl's status
             For i = 0 To NumApp - 1
 
@@ -1449,7 +1439,6 @@ SS_Index_error_1:
     ''' consecutive failed checks and resets to 0 once connected.
     ''' </summary>
     Public Sub CheckEFC21Connect()
-        Dim tmpStatus As Integer
         On Error GoTo Check_error_1
 
 
@@ -1458,10 +1447,8 @@ SS_Index_error_1:
                 EFC21ConnectCount)
 
             EFC21Dll.EFC21_Disconnect()
-            tmpStatus = EFC21Dll.EFC21_Connect(RemoteSvrIP, RemoteSvrPort, LocalIP, _
-                                          LocalPort, FirstRun, TimerCounter)
-
-            If tmpStatus > 0 Then
+            If EFC21Dll.EFC21_Connect(RemoteSvrIP, RemoteSvrPort, LocalIP, _
+                                          LocalPort, FirstRun, TimerCounter) > 0 Then
                 PMDll.WriteMsgFile(MsgFileName, "Found EforceCon Svr and connecting.")
             Else
                 PMDll.WriteMsgFile(MsgFileName, "Error: Connect to EforceCon Svr failed: " & _

@@ -23,8 +23,6 @@ Partial Module PMPtnRateFuncs
         ' in remnant code means editing a lot of other parts of code, the choice 
         ' is to use "index numbers" instead of unit item as function parameter.
 
-        Dim tmp As String
-
         SendMail = False
         ' Any failure, such as a missing attachment file, an unknown encoding name or an SMTP
         ' error, jumps to Errhand and returns False.
@@ -136,8 +134,7 @@ Partial Module PMPtnRateFuncs
             bodytext = My.Computer.FileSystem.ReadAllText(Units(Num).WBmail.Attachment(1), Encoding.UTF8)
             ' The body's image002.png reference becomes cid:Logo, which points at the logo
             ' attachment's ContentId. Both names must stay in step.
-            tmp = Replace(bodytext, "image002.png", "cid:Logo")
-            mymsg.Body = Replace(tmp, "</body>", Units(Num).WBmail.EmailSignature + "</body>")
+            mymsg.Body = Replace(Replace(bodytext, "image002.png", "cid:Logo"), "</body>", Units(Num).WBmail.EmailSignature + "</body>")
         End If
 
         ' Send email

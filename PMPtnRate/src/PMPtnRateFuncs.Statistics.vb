@@ -11,7 +11,6 @@ Partial Module PMPtnRateFuncs
         Dim Avg As Double
         Dim idx As Integer
         Dim Std As Double
-        Dim RtnStd As Double
         Dim ErrVal As Double
         ErrVal = -99999
 
@@ -33,9 +32,7 @@ Partial Module PMPtnRateFuncs
         End If
 
         ' Example: values 2 and 4 give mean 3, deviation 1, result 33.3.
-        RtnStd = 100 * Std / Avg
-
-        StdPercent = RtnStd
+        StdPercent = 100 * Std / Avg
 
         Exit Function
 ' Any runtime error yields -99999.
