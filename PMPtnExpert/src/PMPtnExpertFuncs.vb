@@ -288,12 +288,12 @@ Module PMPtnExpertFuncs
     ''' 2; otherwise any status of 1 gives 1. A running status other than 2 always gives 3.
     ''' </summary>
     Public Function SetMdlSts(Num As Integer) As Boolean
-        Dim bPre_Alert As Boolean = False
-        Dim bAlertSts As Boolean = False
+        Dim bAlarm As Boolean = False
+        Dim bPreAlarm As Boolean = False
 
         SetMdlSts = False
-        bPre_Alert = False
-        bAlertSts = False
+        bAlarm = False
+        bPreAlarm = False
 
         ' Set before the Try so that a failure leaves the model offline rather than carrying last
         ' cycle's status.
@@ -302,18 +302,18 @@ Module PMPtnExpertFuncs
         Try
 
             'Alert status
-            bPre_Alert = IIf(Mdls(Num).AlertAlmSts = 2 Or _
+            bAlarm = IIf(Mdls(Num).AlertAlmSts = 2 Or _
                              Mdls(Num).SSAlmSts = 2 Or _
                              Mdls(Num).PredTAlmSts = 2, True, False)
             'Pre-Alert status
-            bAlertSts = IIf(Mdls(Num).AlertAlmSts = 1 Or _
+            bPreAlarm = IIf(Mdls(Num).AlertAlmSts = 1 Or _
                             Mdls(Num).SSAlmSts = 1 Or _
                             Mdls(Num).PredTAlmSts = 1, True, False)
 
             Select Case Mdls(Num).runningSts
 
                 Case 2
-                    Mdls(Num).MdlSts = IIf(bPre_Alert, 2, IIf(bAlertSts, 1, 0))
+                    Mdls(Num).MdlSts = IIf(bAlarm, 2, IIf(bPreAlarm, 1, 0))
 
                 Case Else
                     Mdls(Num).MdlSts = 3
@@ -426,7 +426,7 @@ Module PMPtnExpertFuncs
             End If
             If My.Computer.FileSystem.FileExists(writeOnceFileName) Then
                 msgStr = msgStr & "The receriver service has NOT used and deleted writeOnce-buffer data file : " & writeOnceFileName & vbCrLf
-                GoTo endCreateWriteBuffer4Engine
+                GoTo endCreateWritebufferFile
             End If
 
 
@@ -508,7 +508,7 @@ Module PMPtnExpertFuncs
         Catch ex As Exception
             msgStr = msgStr & "Error: CreateWritebufferFile function exception error. " & vbCrLf
         End Try
-endCreateWriteBuffer4Engine:
+endCreateWritebufferFile:
 
     End Function
     Public Function ReadBufferFileFromEngine() As Boolean
@@ -839,39 +839,39 @@ OPT_Index_error_1:
     ''' </summary>
     Public Function FindLatestDataFile(Num As Integer) As Boolean
         On Error GoTo FindLatestDataFile_error_1
-        Dim FolderList As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
+        Dim FileList As System.Collections.ObjectModel.ReadOnlyCollection(Of String)
         FindLatestDataFile = False
-        FolderList = My.Computer.FileSystem.GetFiles(Mdls(Num).PathOutput & "\", FileIO.SearchOption.SearchTopLevelOnly, "*.tmp")
-        Dim fileNum As Integer = FolderList.Count
-        Dim CreationTime(fileNum) As IO.FileInfo
+        FileList = My.Computer.FileSystem.GetFiles(Mdls(Num).PathOutput & "\", FileIO.SearchOption.SearchTopLevelOnly, "*.tmp")
+        Dim fileNum As Integer = FileList.Count
+        Dim DataFiles(fileNum) As IO.FileInfo
         Dim i As Integer
         Dim latestFileIndex As Integer
         Dim latestCreationTime As Date
 
         For i = 0 To fileNum - 1
-            CreationTime(i) = My.Computer.FileSystem.GetFileInfo(FolderList(i))
+            DataFiles(i) = My.Computer.FileSystem.GetFileInfo(FileList(i))
         Next i
 
         ' Starts from the last listed file. An earlier file replaces it only if its creation time
         ' is strictly later, so ties keep the last one.
         latestFileIndex = fileNum - 1
-        latestCreationTime = CreationTime(latestFileIndex).CreationTime
+        latestCreationTime = DataFiles(latestFileIndex).CreationTime
 
 
         For i = 0 To fileNum - 2
 
 
 
-            If latestCreationTime < CreationTime(i).CreationTime Then
+            If latestCreationTime < DataFiles(i).CreationTime Then
                 latestFileIndex = i
-                latestCreationTime = CreationTime(i).CreationTime
+                latestCreationTime = DataFiles(i).CreationTime
             End If
         Next i
 
 
-        If CreationTime(latestFileIndex).CreationTime > Mdls(Num).DataFileDate Then
-            Mdls(Num).DataFileDate = CreationTime(latestFileIndex).CreationTime
-            Mdls(Num).DataFileName = CreationTime(latestFileIndex).FullName
+        If DataFiles(latestFileIndex).CreationTime > Mdls(Num).DataFileDate Then
+            Mdls(Num).DataFileDate = DataFiles(latestFileIndex).CreationTime
+            Mdls(Num).DataFileName = DataFiles(latestFileIndex).FullName
             Return True
         End If
         Mdls(Num).DataFileName = ""
@@ -955,7 +955,7 @@ PtnInit_error_1:
 
         On Error GoTo ReadCfg_error_1
         ReadCfg = False
-        Dim tmpvalue As Integer
+        Dim FirstUnitLine As Integer
         fileInfo = My.Computer.FileSystem.GetFileInfo(CfgFileName)
         If fileInfo.LastWriteTime = CfgFileDate Then
 
@@ -985,13 +985,13 @@ PtnInit_error_1:
 
         If LineStr(6) = "" Then
             debugShowMsg = "N"
-            tmpvalue = 8
+            FirstUnitLine = 8
             msgStr += "Expert Version is ver. 5.5 and below" & vbNewLine & "debug show flag = " & debugShowMsg & vbNewLine
 
         Else
             tmpStr = Split(LineStr(6), "=")
             debugShowMsg = tmpStr(1)
-            tmpvalue = 9
+            FirstUnitLine = 9
             msgStr += "Expert Version is ver. 5.6 and above" & vbNewLine & "debug show flag = " & debugShowMsg & vbNewLine
 
         End If
@@ -1014,13 +1014,13 @@ PtnInit_error_1:
 
             'Continue to read
             'Loop for each Unit no.=Units(i), the startpoint = tmpStr(i*4+NumAll)
-            tmpStr = Split(LineStr(tmpvalue + NumAll), "=")
+            tmpStr = Split(LineStr(FirstUnitLine + NumAll), "=")
             ' A unit block is a name line, a model-count line, one line per model and two further
             ' lines, 4 + NumMdls in all. Example: a first block at 9 with 3 models has its name at
             ' 9, count at 10 and models at 11 to 13, and the next block starts at 16.
             Units(i).UnitName = tmpStr(1)
 
-            tmpStr = Split(LineStr(tmpvalue + 1 + NumAll), "=")
+            tmpStr = Split(LineStr(FirstUnitLine + 1 + NumAll), "=")
             Units(i).NumMdls = tmpStr(1)
 
             ' Unit status tags use fixed field suffixes. These names head the each-cycle buffer
@@ -1034,7 +1034,7 @@ PtnInit_error_1:
             For j = 0 To Units(i).NumMdls - 1
                 ' Loop for all the Mdls.
                 'Now start to read the machine
-                tmpStr = Split(LineStr(j + tmpvalue + 2 + NumAll), "=")
+                tmpStr = Split(LineStr(j + FirstUnitLine + 2 + NumAll), "=")
                 Mdls(j + NumApp).NameMdl = tmpStr(1)
                 ' A date ten years back forces ReadMdlCfg to load the model file even if it was
                 ' loaded before.
