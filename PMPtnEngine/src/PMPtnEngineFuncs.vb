@@ -229,10 +229,10 @@ Public CfgFileName As String = "PMPtnEngine.cfg"    'CFG file name
         '----Create-Write-Buffer Tage List -----
         Try
             ' Cleared first, so a cfg reload does not append to the old lists.
-            For first1 As Integer = 0 To 1
-                tagList4WriteBufferEachcycle(first1) = ""
-                tagList4WriteBufferOnce(first1) = ""
-            Next first1
+            For listNo As Integer = 0 To 1
+                tagList4WriteBufferEachcycle(listNo) = ""
+                tagList4WriteBufferOnce(listNo) = ""
+            Next listNo
 
             '---Create Tag list---
             '每个周期写入
@@ -1647,7 +1647,7 @@ ex:
     ''' Called after the orders are built, so it only rescales the written values. It leaves the
     ''' rank order unchanged.
     ''' </summary>
-    Public Function DelMinorContrbt(ByVal Num As Integer) As Boolean
+    Public Function ScaleContrbtToAvg(ByVal Num As Integer) As Boolean
         On Error GoTo ex
 
 
@@ -1659,9 +1659,9 @@ ex:
         Dim DeltaXopt() As Double
         Dim TotContrbtNorm As Double, TotContrbtDyn As Double, TotContrbtOPT As Double
         Dim TotPctNorm As Double, TotPctDyn As Double, TotPctOPT As Double
-        Dim MinPct As Double
+        Dim AvgPct As Double
 
-        DelMinorContrbt = False
+        ScaleContrbtToAvg = False
         ReDim DeltaXnormal(Mdls(Num).NumInput)
         ReDim DeltaXdynamic(Mdls(Num).NumInput)
         ReDim Residual(Mdls(Num).NumInput)
@@ -1673,12 +1673,12 @@ ex:
 
         ' Divides by the average share 100/(NumInput+1). Example: NumInput 9 gives 10, so a 25 %
         ' contribution is written as 2.5. Values above 1 mean above-average influence.
-        MinPct = 100 / (Mdls(Num).NumInput + 1)
+        AvgPct = 100 / (Mdls(Num).NumInput + 1)
         For i = 0 To Mdls(Num).NumInput - 1
             '-----scale the contributions to the average value
-            Mdls(Num).ContrbtNormal(i) = Mdls(Num).ContrbtNormal(i) / MinPct
-            Mdls(Num).ContrbtDynamic(i) = Mdls(Num).ContrbtDynamic(i) / MinPct
-            Mdls(Num).ContrbtOPT(i) = Mdls(Num).ContrbtOPT(i) / MinPct
+            Mdls(Num).ContrbtNormal(i) = Mdls(Num).ContrbtNormal(i) / AvgPct
+            Mdls(Num).ContrbtDynamic(i) = Mdls(Num).ContrbtDynamic(i) / AvgPct
+            Mdls(Num).ContrbtOPT(i) = Mdls(Num).ContrbtOPT(i) / AvgPct
         Next i
 
         Return True
@@ -1697,7 +1697,7 @@ ex:
         ' Each input gets three scores, each on a 0..100 scale: normal (weighted value minus
         ' mean), dynamic (change against the oldest kept sample) and optimal (distance from the
         ' optimal value, outside the allowance band). Inputs whose ShowTag is "Null" score 0. The
-        ' orders are taken from these percentages before DelMinorContrbt rescales them. Scaling by
+        ' orders are taken from these percentages before ScaleContrbtToAvg rescales them. Scaling by
         ' one common factor keeps the orders valid.
         On Error GoTo ex
 
@@ -1916,8 +1916,8 @@ ex:
         '----Update the order in optimal direction
         DataSort(Mdls(Num).ContrbtOPT, Mdls(Num).NumInput, Mdls(Num).OCtbOrder)
 
-        '----Delete the minor contributions
-        DelMinorContrbt(Num)
+        '----Scale the contributions to the average share
+        ScaleContrbtToAvg(Num)
 
         '-----build labels in diagnosis out put
         If Not BuildDesc4CtbOutput(Num) Then
