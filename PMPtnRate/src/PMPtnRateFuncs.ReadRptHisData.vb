@@ -74,7 +74,7 @@ Partial Module PMPtnRateFuncs
         Dim Tags() As String
         Dim k As Long
         Dim NumInputs As Integer
-        Dim pv2(,) As Integer
+        Dim NumWtMdls(,) As Integer
         For m = 0 To Units(Num).NumMdls - 1
             PMDll.WriteMsgFile(MsgFileName, "------ReadRptHisData 5: read mdl data No./Name. " & m & " / " & Units(Num).Mdls(m).MdlName)
             ' This is the last contributor index to read: at most five contributors, fewer when
@@ -559,15 +559,15 @@ Partial Module PMPtnRateFuncs
             If Units(Num).Rpts.AltType(m) = 2 And Units(Num).Rpts.AltCategory(m) = 1 Then Units(Num).Rpts.Analytics(m) = "导致工况异常的前5个可能原因(工位号见下). 触发警告的可能性总和为: " & Left(TempD.ToString, 5) & "%" 'F7
             If Units(Num).Rpts.AltType(m) = 2 And Units(Num).Rpts.AltCategory(m) = 2 Then Units(Num).Rpts.Analytics(m) = "引起波动的前5个可能原因(工位号见下). 触发警告的可能性总和为: " & Left(TempD.ToString, 5) & "%" 'F7
         Next m
-        ' pv2 counts, per position, the models with a safe, SS or opt weight above 0.0001.
-        ReDim pv2(Units(Num).NumPositions + 1, 4)
+        ' NumWtMdls counts, per position, the models with a safe, SS or opt weight above 0.0001.
+        ReDim NumWtMdls(Units(Num).NumPositions + 1, 4)
 
         PMDll.WriteMsgFile(MsgFileName, "ReadRptHisData: Position Score")
 
         For L = 0 To Units(Num).NumPositions - 1
-            pv2(L, 0) = 0
-            pv2(L, 1) = 0
-            pv2(L, 2) = 0
+            NumWtMdls(L, 0) = 0
+            NumWtMdls(L, 1) = 0
+            NumWtMdls(L, 2) = 0
             For V = 4 To 9 'F7
                 Units(Num).Rpts.Total(V) += Units(Num).Rpts.PositionScore(L, V)
             Next V
@@ -592,9 +592,9 @@ Partial Module PMPtnRateFuncs
 
         'F7''
         For m = 0 To Units(Num).NumMdls - 1
-            If Units(Num).Mdls(m).Proportion4Safe > 0.0001 Then pv2(Units(Num).Mdls(m).PositionNo - 1, 0) = pv2(Units(Num).Mdls(m).PositionNo - 1, 0) + 1
-            If Units(Num).Mdls(m).Proportion4SS > 0.0001 Then pv2(Units(Num).Mdls(m).PositionNo - 1, 1) = pv2(Units(Num).Mdls(m).PositionNo - 1, 1) + 1
-            If Units(Num).Mdls(m).Proportion4Opt > 0.0001 Then pv2(Units(Num).Mdls(m).PositionNo - 1, 2) = pv2(Units(Num).Mdls(m).PositionNo - 1, 2) + 1
+            If Units(Num).Mdls(m).Proportion4Safe > 0.0001 Then NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 0) = NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 0) + 1
+            If Units(Num).Mdls(m).Proportion4SS > 0.0001 Then NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 1) = NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 1) + 1
+            If Units(Num).Mdls(m).Proportion4Opt > 0.0001 Then NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 2) = NumWtMdls(Units(Num).Mdls(m).PositionNo - 1, 2) + 1
             ' Each model adds a weighted share of its mean score. Example: score 90, Proportion
             ' 50, Proportion4Safe 40 and a position weight sum of 20 give 90 * 50 * 40 / 100 / 20
             ' = 90.
@@ -604,9 +604,9 @@ Partial Module PMPtnRateFuncs
         Next m
         For L = 0 To Units(Num).NumPositions - 1
             ' A position with no model carrying that weight is reported as 0, whatever was summed.
-            Units(Num).Rpts.PositionScore(L, 1) = IIf(pv2(L, 0) < 1, 0, Units(Num).Rpts.PositionScore(L, 1))
-            Units(Num).Rpts.PositionScore(L, 2) = IIf(pv2(L, 1) < 1, 0, Units(Num).Rpts.PositionScore(L, 2))
-            Units(Num).Rpts.PositionScore(L, 3) = IIf(pv2(L, 2) < 1, 0, Units(Num).Rpts.PositionScore(L, 3))
+            Units(Num).Rpts.PositionScore(L, 1) = IIf(NumWtMdls(L, 0) < 1, 0, Units(Num).Rpts.PositionScore(L, 1))
+            Units(Num).Rpts.PositionScore(L, 2) = IIf(NumWtMdls(L, 1) < 1, 0, Units(Num).Rpts.PositionScore(L, 2))
+            Units(Num).Rpts.PositionScore(L, 3) = IIf(NumWtMdls(L, 2) < 1, 0, Units(Num).Rpts.PositionScore(L, 3))
         Next L
 
         '' Unit Score

@@ -5,7 +5,7 @@ Partial Module PMPtnRateFuncs
     Function SearchRptFile(ByVal UnitNm As String, ByVal RptFile As String) As Boolean
         On Error GoTo ErrHandler
         Dim info As IO.FileInfo()
-        Dim str1 As System.DateTime
+        Dim tmNow As System.DateTime
         Dim i As Integer
         Dim ival As Integer
 
@@ -22,11 +22,11 @@ Partial Module PMPtnRateFuncs
         End If
 
         'Delete files 90days earlier from current time 
-        str1 = Now
+        tmNow = Now
         For i = 0 To ival - 1
             info(i) = My.Computer.FileSystem.GetFileInfo(Files(i))
             ' DateDiff by day counts calendar-day boundaries between the creation time and now.
-            If DateDiff(DateInterval.Day, info(i).CreationTime, str1) > 90 Then
+            If DateDiff(DateInterval.Day, info(i).CreationTime, tmNow) > 90 Then
                 My.Computer.FileSystem.DeleteFile(Files(i))
             End If
         Next

@@ -129,11 +129,11 @@ Partial Module PMPtnRateFuncs
             ' "None" turns the list off. An empty entry, such as from a trailing ';', makes Add
             ' throw and the send fails.
             If Units(UNum).WBmail.ToEmail <> "None" Then
-                Dim aryXXX() As String
+                Dim aryEmail() As String
 
-                aryXXX = Split(Units(UNum).WBmail.ToEmail, ";")
-                For numAddr1 = 0 To UBound(aryXXX)
-                    email.To.Add(aryXXX(numAddr1))
+                aryEmail = Split(Units(UNum).WBmail.ToEmail, ";")
+                For numAddr1 = 0 To UBound(aryEmail)
+                    email.To.Add(aryEmail(numAddr1))
                 Next
 
             End If
@@ -143,11 +143,11 @@ Partial Module PMPtnRateFuncs
             Next
 
             If Units(UNum).WBmail.CcEmail <> "None" Then
-                Dim aryXXX() As String
-                aryXXX = Split(Units(UNum).WBmail.CcEmail, ";")
+                Dim aryEmail() As String
+                aryEmail = Split(Units(UNum).WBmail.CcEmail, ";")
 
-                For numAddr2 = 0 To UBound(aryXXX)
-                    email.CC.Add(aryXXX(numAddr2))
+                For numAddr2 = 0 To UBound(aryEmail)
+                    email.CC.Add(aryEmail(numAddr2))
                 Next
 
             End If
