@@ -88,7 +88,7 @@ Partial Public Class MngrCCP
                     ' The fill is inset by half the 4 px pen width on each side so it does not
                     ' cover the inner half of the outline drawn first. Example: 428 by 384 becomes
                     ' 424 by 380, offset by 2, 2.
-                    g.FillEllipse(lgBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), (P2(0) - P1(0)) - pen1.Width, (P2(1) - P1(1)) - pen1.Width)
+                    g.FillEllipse(lgBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, (P2(0) - P1(0)) - pen1.Width, (P2(1) - P1(1)) - pen1.Width)
 
                 Else
                     'fill the ball
@@ -97,7 +97,7 @@ Partial Public Class MngrCCP
                     Dim pthGrBrush As New PathGradientBrush(path5)
                     pthGrBrush.CenterColor = Color.Lime
                     pthGrBrush.SurroundColors = clrTemp
-                    g.FillEllipse(pthGrBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), (P2(0) - P1(0)) - pen1.Width, (P2(1) - P1(1)) - pen1.Width)
+                    g.FillEllipse(pthGrBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, (P2(0) - P1(0)) - pen1.Width, (P2(1) - P1(1)) - pen1.Width)
 
                 End If
 
@@ -161,7 +161,7 @@ Partial Public Class MngrCCP
                     P22 = New Point(r(1), r(2))
                     P11 = New Point(r(3), r(4))
                     Dim lgBrush As New LinearGradientBrush(P22, P11, Color.Lime, Color.RoyalBlue)
-                    g.FillEllipse(lgBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), 428 - pen1.Width, 64 - pen1.Width)
+                    g.FillEllipse(lgBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, 428 - pen1.Width, 64 - pen1.Width)
 
                 Else
                     'fill the ball
@@ -170,7 +170,7 @@ Partial Public Class MngrCCP
                     Dim pthGrBrush As New PathGradientBrush(path5)
                     pthGrBrush.CenterColor = Color.Lime
                     pthGrBrush.SurroundColors = clrTemp
-                    g.FillEllipse(pthGrBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), 428 - pen1.Width, 64 - pen1.Width)
+                    g.FillEllipse(pthGrBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, 428 - pen1.Width, 64 - pen1.Width)
 
                 End If
 
@@ -214,7 +214,7 @@ Partial Public Class MngrCCP
                     P22 = New Point(r(1), r(2))
                     P11 = New Point(r(3), r(4))
                     Dim lgBrush As New LinearGradientBrush(P22, P11, Color.Lime, Color.RoyalBlue)
-                    g.FillEllipse(lgBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), 64 - pen1.Width, 384 - pen1.Width)
+                    g.FillEllipse(lgBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, 64 - pen1.Width, 384 - pen1.Width)
 
                 Else
                     'fill the ball
@@ -223,7 +223,7 @@ Partial Public Class MngrCCP
                     Dim pthGrBrush As New PathGradientBrush(path5)
                     pthGrBrush.CenterColor = Color.Lime
                     pthGrBrush.SurroundColors = clrTemp
-                    g.FillEllipse(pthGrBrush, CType(P1(0) + pen1.Width / 2, Single), CType(P1(1) + pen1.Width / 2, Single), 64 - pen1.Width, 384 - pen1.Width)
+                    g.FillEllipse(pthGrBrush, P1(0) + pen1.Width / 2, P1(1) + pen1.Width / 2, 64 - pen1.Width, 384 - pen1.Width)
 
                 End If
 

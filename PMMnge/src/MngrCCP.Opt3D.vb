@@ -36,7 +36,7 @@ Partial Public Class MngrCCP
                 theta = Math.Atan2(Y, X)
                 ' tan(atan2(Y, X)) is Y/X, and the sign factor turns this into Y/|X| * 1.66 *
                 ' RadiusX. Example: X = -1, Y = 1, RadiusX = 100 gives 166.
-                yoEgdeXt = Math.Tan(theta) * (1.66 * CDbl(RadiusX) * CDbl(X) / Math.Abs(CDbl(X)))
+                yoEgdeXt = Math.Tan(theta) * (1.66 * CDbl(RadiusX) * X / Math.Abs(X))
 
                 ' The first point lies 1.66 radii out on the side (X, Y) points to. Screen y grows
                 ' downward, hence centerY minus.

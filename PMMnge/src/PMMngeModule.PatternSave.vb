@@ -172,7 +172,7 @@ Partial Module PMMngeModule
                 Sstr = Sstr & StrTmp2 & vbCrLf & "NUMSHIFTSPERDAY=" & Units(ActUnit(a)).NumShiftPerDay & vbCrLf
                 ' Date.ToString formats with the current culture, so the text depends on the
                 ' machine's regional settings.
-                StrTmp = "SHIFTTABLE=" & CType(Units(ActUnit(a)).ShiftStartDate, Date).ToString
+                StrTmp = "SHIFTTABLE=" & Units(ActUnit(a)).ShiftStartDate.ToString
 
                 For b = 0 To Units(ActUnit(a)).NumShiftPerDay - 1
                     StrTmp = StrTmp & "=" & Units(ActUnit(a)).ShiftLength(b)
