@@ -271,17 +271,13 @@ Partial Public Class Form1
 
     Private Function compareLocalIPandSvrIP() As Boolean
         Dim LoclPC As Boolean = False
-        Dim strHostName As String = System.Net.Dns.GetHostName()
-        Dim ipEntry As System.Net.IPHostEntry = System.Net.Dns.GetHostEntry(strHostName)
-        Dim addr() As System.Net.IPAddress = ipEntry.AddressList
+        Dim addr() As System.Net.IPAddress = System.Net.Dns.GetHostEntry(System.Net.Dns.GetHostName()).AddressList
         Dim i As IPAddress
-        Dim b As String
 
         For Each i In addr
-            b = i.ToString()
             ' The addresses are compared as text, so GALLENEXSvrIP must be written exactly as ToString
             ' gives it.
-            If b = GALLENEXSvrIP Then
+            If i.ToString() = GALLENEXSvrIP Then
                 LoclPC = True
                 Exit For
             End If

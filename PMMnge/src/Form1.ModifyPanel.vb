@@ -29,16 +29,13 @@ Partial Public Class Form1
                         ' Any change of the name starts a "save as" under the new name rather than
                         ' renaming in place.
                         If DataGridView1.Item("Col_Val", 0).Value <> PrjName Then
-                            Dim confirm As Boolean
-                            confirm = (MsgBox("You are going to create new project " & DataGridView1.Item("Col_Val", 0).Value & ". Please select project path. Continue ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "GALLENEX Manager") = MsgBoxResult.Yes)
-                            If confirm = True Then
-                                Dim savename As String, saveprj As Boolean
+                            If MsgBox("You are going to create new project " & DataGridView1.Item("Col_Val", 0).Value & ". Please select project path. Continue ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "GALLENEX Manager") = MsgBoxResult.Yes Then
+                                Dim savename As String
                                 savename = PrjName
                                 PrjName = DataGridView1.Item("Col_Val", 0).Value
-                                saveprj = SaveasPrj()
                                 ' SaveasPrj reads PrjName, so the new name must be set before the
                                 ' call; a failed save puts the old name back.
-                                If saveprj = True Then
+                                If SaveasPrj() = True Then
                                 Else
                                     ' Cannot save file
                                     PrjName = savename

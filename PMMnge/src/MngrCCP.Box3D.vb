@@ -269,8 +269,7 @@ Partial Public Class MngrCCP
         ' gives (240, 240, 240). Color.FromArgb rejects components outside 0–255, so colorBlue
         ' must stay within 153 to 245.
         Dim a = CType((colorBlue - 156) / 84 * 230 + 10, Integer)
-        Dim redColor = a
-        Dim brush1 = New SolidBrush(Color.FromArgb(redColor, a, colorBlue))
+        Dim brush1 = New SolidBrush(Color.FromArgb(a, a, colorBlue))
 
         g.FillEllipse(brush1, x - radius, y - radius, 2 * radius, 2 * radius)
 

@@ -11,7 +11,6 @@ Partial Public Class MngrCCP
         Dim iWB_ValueL3 As Integer
         Dim iDBcP_StndBy As Integer
         Dim ObjValue As Object
-        Dim sDBcP_StndBy As String
         Dim sWBcP_StndBy As String = ""
 
         ' The Catch is empty. Any exception stops the refresh, and the controls not yet reached
@@ -97,8 +96,7 @@ Partial Public Class MngrCCP
             ' reads are missing, the sum is -297 and the count becomes NumMdl + 297.
             iDBcP_StndBy = Units(CurrentUnitNo).NumMdl - iWB_ValueL3
 
-            sDBcP_StndBy = iDBcP_StndBy.ToString & "       " & sWBcP_StndBy
-            Label23_BrkDnAppNum.Text = sDBcP_StndBy
+            Label23_BrkDnAppNum.Text = iDBcP_StndBy.ToString & "       " & sWBcP_StndBy
 
         Catch ex As Exception
 

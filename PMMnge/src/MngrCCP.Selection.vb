@@ -231,8 +231,6 @@ Partial Public Class MngrCCP
         Dim iApp As Integer
         Dim iModel As Integer
         Dim p1 As Object
-        Dim correctname As String
-        Dim tmpstr As String
         Dim tmparr() As String
         Dim StsString() As String
         StsString = {"N", "P", "A", "S"}
@@ -244,9 +242,7 @@ Partial Public Class MngrCCP
             ' "(A) Reactor".
             tmparr = Split(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_")
 
-            tmpstr = Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\")
-            correctname = tmpstr + "_STATUS.PV"
-            p1 = AxDbCommOcxFC71.GetData(correctname)
+            p1 = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
             ' A missing reading and any value outside 0..3 both become 3, so StsString is never
             ' indexed out of range. The value is stored in Sts as well as shown.
             If p1 Is Nothing Then
@@ -313,8 +309,6 @@ Partial Public Class MngrCCP
         Dim iApp As Integer
         Dim iModel As Integer
         Dim p1 As Object
-        Dim correctname As String
-        Dim tmpstr As String
         Dim tmparr() As String
         Dim StsString() As String
         StsString = {"N", "P", "A", "S"}
@@ -322,9 +316,7 @@ Partial Public Class MngrCCP
         For iModel = 0 To Units(CurrentUnitNo).NumMdl - 1
             tmparr = Split(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_")
 
-            tmpstr = Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\")
-            correctname = tmpstr + "_STATUS.PV"
-            p1 = AxDbCommOcxFC71.GetData(correctname)
+            p1 = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
             If p1 Is Nothing Then
                 iApp = 3
             Else

@@ -413,7 +413,6 @@ Partial Module PMMngeModule
     End Function
 
     Public Function SaveasPrj() As Boolean
-        Dim Ret As String
         Form1.ShowMsg(vbCrLf & "SaveAs project ...")
         Dim bRet As Boolean = False
 
@@ -424,8 +423,7 @@ Partial Module PMMngeModule
             ' Save As keeps the old project.
             Dim oldPrjName As String = PrjName
             PrjName = newPrjName
-            Ret = SavePrj(newPrjPath, newPrjCfgName, newPrjName, False)
-            If Ret = "ok" Then
+            If SavePrj(newPrjPath, newPrjCfgName, newPrjName, False) = "ok" Then
                 PrjPath = newPrjPath
                 PrjCfgName = newPrjCfgName
                 bRet = True

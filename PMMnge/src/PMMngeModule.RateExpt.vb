@@ -152,9 +152,8 @@ Partial Module PMMngeModule
                 LineCount = LineCount + 1
                 Units(intUnitNo).NumGrp = CInt(strTmp(1))
                 ReDim Units(intUnitNo).GrpName(Units(intUnitNo).NumGrp - 1)
-                Dim tmpCount As String = strTmp(2)
                 Dim tmpSplit() As String
-                tmpSplit = Split(tmpCount, ",")
+                tmpSplit = Split(strTmp(2), ",")
                 For GrpCount As Integer = 0 To Units(intUnitNo).NumGrp - 1
                     Units(intUnitNo).GrpName(GrpCount) = tmpSplit(GrpCount)
                 Next
