@@ -147,12 +147,12 @@ Partial Public Class MngrCCP
                 pen1.Width = 4
                 pen1.Color = Color.DarkBlue
                 P1(0) = TopviewCenter(0) - XRadius
-                P1(1) = TopviewCenter(1) - 32
+                P1(1) = TopviewCenter(1) - ZRadiusTop
                 ' 428 is 2 × XRadius, and 64 is twice the 32 px z semi-axis used in calcNewPC3D.
                 g.DrawEllipse(pen1, P1(0), P1(1), 428, 64)
                 If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
 
-                    r = GradientBrushLocation(OptLocTopView(0), OptLocTopView(1), TopviewCenter(0), TopviewCenter(1), XRadius, 32)
+                    r = GradientBrushLocation(OptLocTopView(0), OptLocTopView(1), TopviewCenter(0), TopviewCenter(1), XRadius, ZRadiusTop)
                     If r(0) <> 1 Then
                         MsgBox("Failed to determine OPT distribution location at top view ellipes.", , "GALLENEX CCP")
                     End If
@@ -201,13 +201,13 @@ Partial Public Class MngrCCP
                 pen1.DashStyle = Drawing2D.DashStyle.Solid
                 pen1.Width = 4
                 pen1.Color = Color.DarkBlue
-                P1(0) = SideviewCenter(0) - 32
+                P1(0) = SideviewCenter(0) - ZRadiusSide
                 P1(1) = SideviewCenter(1) - YRadius
                 ' 64 is twice the 32 px z semi-axis, and 384 is 2 × YRadius.
                 g.DrawEllipse(pen1, P1(0), P1(1), 64, 384)
                 If Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOPT = "Y" Then
 
-                    r = GradientBrushLocation(OptLocSideView(0), OptLocSideView(1), SideviewCenter(0), SideviewCenter(1), 32, YRadius)
+                    r = GradientBrushLocation(OptLocSideView(0), OptLocSideView(1), SideviewCenter(0), SideviewCenter(1), ZRadiusSide, YRadius)
                     If r(0) <> 1 Then
                         MsgBox("Failed to determine OPT distribution location at side view ellipes.", , "GALLENEX CCP")
                     End If
@@ -449,8 +449,8 @@ Partial Public Class MngrCCP
 
     ''' <summary>
     ''' PC rows 0, 1 and 2 are the point's x, y and z in column 0. Each view pairs two of them with
-    ''' the matching BoxBorder semi-axes and the drawn ellipse's pixel semi-axes; 32 is half the 64
-    ''' px thickness of the top and side ellipses.
+    ''' the matching BoxBorder semi-axes and the drawn ellipse's pixel semi-axes; ZRadiusTop and
+    ''' ZRadiusSide are half the 64 px thickness of the top and side ellipses.
     ''' </summary>
     Public Sub calcNewPC3D()
 
@@ -461,13 +461,13 @@ Partial Public Class MngrCCP
         TopViewX = PC(0, 0)
         TopViewY = PC(2, 0)
         spinPC(viewAngleCCP, 1, PC(0, 0), PC(2, 0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0),
-                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), XRadius, 32, TopViewX, TopViewY)
+                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), XRadius, ZRadiusTop, TopViewX, TopViewY)
         SideViewX = PC(2, 0)
         SideViewY = PC(1, 0)
         ' -55 is fixed here and equals viewAngleCCP − 90 only by value, so changing viewAngleCCP
         ' does not move the side view.
         spinPC(-55, 2, PC(2, 0), PC(1, 0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2),
-                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), 32, YRadius, SideViewX, SideViewY)
+                Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), ZRadiusSide, YRadius, SideViewX, SideViewY)
 
         'set location for front view point
         FrontViewX = FrontviewCenter(0) + FrontViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius
@@ -480,14 +480,14 @@ Partial Public Class MngrCCP
         If Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             TopViewY = TopviewCenter(1)
         Else
-            TopViewY = TopviewCenter(1) - TopViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
+            TopViewY = TopviewCenter(1) - TopViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * ZRadiusTop
         End If
 
 
         If Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             SideViewX = SideviewCenter(0)
         Else
-            SideViewX = SideviewCenter(0) + SideViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32
+            SideViewX = SideviewCenter(0) + SideViewX / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * ZRadiusSide
         End If
         SideViewY = SideviewCenter(1) - SideViewY / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius
 

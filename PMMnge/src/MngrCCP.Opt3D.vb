@@ -76,33 +76,31 @@ Partial Public Class MngrCCP
         OptLocSideView(1) = CInt(Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(1))
 
         If Units(CurrentUnitNo).MdlPara(CurrentAppNo).TopViewSpinAngle = 0 Then
-            ' The pixel half-extents 214, 192 and 32 must match the ones used in the scaling
-            ' below.
-            spinPC(0, 0, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(1), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), 214, 192, OptLocFrontView(0), OptLocFrontView(1))
-            spinPC(viewAngleCCP, 1, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), 214, 32, OptLocTopView(0), OptLocTopView(1))
-            spinPC(-55, 2, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(1), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), 32, 192, OptLocSideView(0), OptLocSideView(1))
+            spinPC(0, 0, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(1), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), XRadius, YRadius, OptLocFrontView(0), OptLocFrontView(1))
+            spinPC(viewAngleCCP, 1, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), XRadius, ZRadiusTop, OptLocTopView(0), OptLocTopView(1))
+            spinPC(-55, 2, Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptPC(1), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2), Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1), ZRadiusSide, YRadius, OptLocSideView(0), OptLocSideView(1))
         End If
 
         ' Divides by the box border and scales to the view's half-extent, subtracting on y for
         ' downward screen y. Example: value 5, border 10, centre x 300 gives 300 + 0.5 * 214 =
         ' 407.
-        OptLocFrontView(0) = CInt(FrontviewCenter(0) + OptLocFrontView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * 214)
-        OptLocFrontView(1) = CInt(FrontviewCenter(1) - OptLocFrontView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * 192)
+        OptLocFrontView(0) = CInt(FrontviewCenter(0) + OptLocFrontView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius)
+        OptLocFrontView(1) = CInt(FrontviewCenter(1) - OptLocFrontView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius)
 
-        OptLocTopView(0) = CInt(TopviewCenter(0) + OptLocTopView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * 214)
+        OptLocTopView(0) = CInt(TopviewCenter(0) + OptLocTopView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(0) * XRadius)
         ' A border near zero on axis 2 would divide by almost nothing, so the point is pinned to
         ' the view centre on that axis.
         If Math.Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             OptLocTopView(1) = TopviewCenter(1)
         Else
-            OptLocTopView(1) = CInt(TopviewCenter(1) - OptLocTopView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32)
+            OptLocTopView(1) = CInt(TopviewCenter(1) - OptLocTopView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * ZRadiusTop)
         End If
         If Math.Abs(Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2)) < 0.001 Then
             OptLocSideView(0) = SideviewCenter(0)
         Else
-            OptLocSideView(0) = CInt(SideviewCenter(0) + OptLocSideView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * 32)
+            OptLocSideView(0) = CInt(SideviewCenter(0) + OptLocSideView(0) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(2) * ZRadiusSide)
         End If
-        OptLocSideView(1) = CInt(SideviewCenter(1) - OptLocSideView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * 192)
+        OptLocSideView(1) = CInt(SideviewCenter(1) - OptLocSideView(1) / Units(CurrentUnitNo).MdlPara(CurrentAppNo).BoxBorder(1) * YRadius)
 
     End Sub
 End Class

@@ -327,14 +327,13 @@ Partial Module PMMngeModule
     Public Sub AddItem() ' Add new unit to end or application
         Try
             If SelectedRoot = True Then ' Root,Add unit
-                ' Style 36 is Yes/No buttons with a question icon, and 6 is the Yes result.
-                If MsgBox("Add new UNIT in the project " & PrjName & " ? ", 36, "GALLENEX Manager") = 6 Then
+                If MsgBox("Add new UNIT in the project " & PrjName & " ? ", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "GALLENEX Manager") = MsgBoxResult.Yes Then
                     AddUnit()
                 End If
             Else
                 ' SelectedApp -1 means a unit node, not an application, is selected.
                 If SelectedApp = -1 Then ' Unit,add application
-                    If MsgBox("Add new APPLICATION in the unit " & Units(SelectedUnit).UnitName & " ?", 36, "GALLENEX Manager") = 6 Then
+                    If MsgBox("Add new APPLICATION in the unit " & Units(SelectedUnit).UnitName & " ?", MsgBoxStyle.YesNo + MsgBoxStyle.Question, "GALLENEX Manager") = MsgBoxResult.Yes Then
                         AddApp(SelectedUnit)
                     End If
                 Else
