@@ -109,15 +109,15 @@ Partial Public Class Form1
             Next
 
 
-            Dim IsAllOneCopy As Boolean
-            IsAllOneCopy = True
+            Dim AllWeightsOne As Boolean
+            AllWeightsOne = True
             For j = 0 To (Units(SelectedUnit).MdlPara(SelectedApp).NumInput - 1)
                 ' Weights within 0.001 of 1 count as one. Any weight outside that range, such as
                 ' 1.002, leaves the flag False.
-                IsAllOneCopy = IIf(Units(SelectedUnit).MdlPara(SelectedApp).Weights(j) > 1.001 Or Units(SelectedUnit).MdlPara(SelectedApp).Weights(j) < 0.999, False, IsAllOneCopy)
+                AllWeightsOne = IIf(Units(SelectedUnit).MdlPara(SelectedApp).Weights(j) > 1.001 Or Units(SelectedUnit).MdlPara(SelectedApp).Weights(j) < 0.999, False, AllWeightsOne)
             Next
 
-            If IsAllOneCopy Then
+            If AllWeightsOne Then
                 Select Case MsgBox("Do you want GALLENEX-AI create model for " & Units(SelectedUnit).MdlPara(SelectedApp).NameMdl, vbYesNo, "GALLENEX Manager")
                     Case vbYes
                         If CreateSafeMdl(SelectedUnit, SelectedApp) Then
@@ -186,44 +186,44 @@ Partial Public Class Form1
 
     Private Sub ExportTagListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExportTagListToolStripMenuItem.Click
         Dim i As Integer
-        Dim bt As String
-        Dim ct() As String
+        Dim csvText As String
+        Dim tagParts() As String
         Try
             ShowMsg(vbCrLf & "Creating tag list ... ")
             AllTagList()
 
-            bt = "点类型,点数量" & vbCrLf
-            bt = bt & 0 & "," & ActNumRtTag & vbCrLf
+            csvText = "点类型,点数量" & vbCrLf
+            csvText = csvText & 0 & "," & ActNumRtTag & vbCrLf
 
-            bt = bt & "0,1,2,4,49,15,13,10,12,11,17,79,19,18,34,51,60,52,53,54,55,56,57,61,62,63,64,65,66,70,91,75,69,36,37,38,39,46,47,48,40,41,42,43,44,45,71,72,73,6,7" & vbCrLf
+            csvText = csvText & "0,1,2,4,49,15,13,10,12,11,17,79,19,18,34,51,60,52,53,54,55,56,57,61,62,63,64,65,66,70,91,75,69,36,37,38,39,46,47,48,40,41,42,43,44,45,71,72,73,6,7" & vbCrLf
 
-            bt = bt & "NAME,KIND,DESC,UNIT,FORMAT,LASTPV,PV,EU,EULO,EUHI,PVRAW,SCALEFL,PVRAWLO,PVRAWHI,STATIS,ALMENAB,DEADBAND,LL,LO,HI,HH,RATE,DEV,LLPR,LOPR,HIPR,HHPR,RATEPR,DEVPR,RATECYC,SP,SQRTFL,ALARMDELAY,LINEFL,LINETBL,ROCFL,ROC,L3,L4,L5,L3PR,L4PR,L5PR,H3PR,H4PR,H5PR,H3,H4,H5,GROUP,INDEX" & vbCrLf
+            csvText = csvText & "NAME,KIND,DESC,UNIT,FORMAT,LASTPV,PV,EU,EULO,EUHI,PVRAW,SCALEFL,PVRAWLO,PVRAWHI,STATIS,ALMENAB,DEADBAND,LL,LO,HI,HH,RATE,DEV,LLPR,LOPR,HIPR,HHPR,RATEPR,DEVPR,RATECYC,SP,SQRTFL,ALARMDELAY,LINEFL,LINETBL,ROCFL,ROC,L3,L4,L5,L3PR,L4PR,L5PR,H3PR,H4PR,H5PR,H3,H4,H5,GROUP,INDEX" & vbCrLf
 
-            bt = bt & "区域,点数量" & vbCrLf
-            bt = bt & 0 & "," & ActNumRtTag & vbCrLf
+            csvText = csvText & "区域,点数量" & vbCrLf
+            csvText = csvText & 0 & "," & ActNumRtTag & vbCrLf
             For i = 0 To (NumRtTag - 1)
                 ' Empty slots are skipped, so the rows written follow ActNumRtTag, not NumRtTag.
                 If Not AllRtTag(i) = "" Then
-                    bt = bt & AllRtTag(i) & "," & 0 & ",,1,3,0,0,,0,100,0,0,0,4095,0,0,0,8,10,92,94,20,20,0,0,0,0,0,0,1,0,0,0,0,,0,0,6,4,2,0,0,0,0,0,0,96,98,100,0,1" & vbCrLf
+                    csvText = csvText & AllRtTag(i) & "," & 0 & ",,1,3,0,0,,0,100,0,0,0,4095,0,0,0,8,10,92,94,20,20,0,0,0,0,0,0,1,0,0,0,0,,0,0,6,4,2,0,0,0,0,0,0,96,98,100,0,1" & vbCrLf
                 End If
             Next
             ' The file is overwritten rather than appended to, and it is written as UTF-8.
-            My.Computer.FileSystem.WriteAllText(PrjPath & "\" & PrjName & "_basic.csv", bt & vbCrLf, False, System.Text.Encoding.UTF8)
+            My.Computer.FileSystem.WriteAllText(PrjPath & "\" & PrjName & "_basic.csv", csvText & vbCrLf, False, System.Text.Encoding.UTF8)
 
             ShowMsg("  Export " & ActNumRtTag & " tags to " & PrjPath & "\" & PrjName & "_basic.csv")
 
-            bt = "点名称,参数名称,保存方式,参数" & vbCrLf
+            csvText = "点名称,参数名称,保存方式,参数" & vbCrLf
             For i = 0 To (NumHisTag - 1)
                 If Not AllHisTag(i) = "" Then
-                    ' Each entry needs a dot. Without one, ct(1) throws and the catch ends the
-                    ' export with no message.
-                    ct = Split(AllHisTag(i), ".")
+                    ' Each entry needs a dot. Without one, tagParts(1) throws and the catch ends
+                    ' the export with no message.
+                    tagParts = Split(AllHisTag(i), ".")
                     ' Each tag writes two rows, one with save mode 0 and one with save mode 3.
-                    bt = bt & ct(0) & "," & ct(1) & ",0,0" & vbCrLf
-                    bt = bt & ct(0) & "," & ct(1) & ",3,1" & vbCrLf
+                    csvText = csvText & tagParts(0) & "," & tagParts(1) & ",0,0" & vbCrLf
+                    csvText = csvText & tagParts(0) & "," & tagParts(1) & ",3,1" & vbCrLf
                 End If
             Next
-            My.Computer.FileSystem.WriteAllText(PrjPath & "\" & PrjName & "_his.csv", bt & vbCrLf, False, System.Text.Encoding.UTF8)
+            My.Computer.FileSystem.WriteAllText(PrjPath & "\" & PrjName & "_his.csv", csvText & vbCrLf, False, System.Text.Encoding.UTF8)
 
             ShowMsg("  Export " & ActNumHisTag & " tags to " & PrjPath & "\" & PrjName & "_his.csv" & vbCrLf & "Export tags done. " & vbCrLf)
 

@@ -18,7 +18,7 @@ Partial Public Class Form1
     ''' </summary>
     Sub ModifyPanel(rowNo As Integer)
         Dim varValue As String, varTemp As Integer, a As Integer, b As Integer, varPara As Double = 0
-        Dim ignore As MDL_Struct
+        Dim mdl As MDL_Struct
         Dim varSplit() As String, varStr() As String
         Dim varNumb() As Integer, colCount As Integer, q As Integer
 
@@ -334,8 +334,8 @@ Partial Public Class Form1
                                 varTemp = varTemp + 1
                                 ' The walk must follow the same position-then-model order used to
                                 ' fill the grid, or rows map to the wrong model.
-                                For Each ignore In Units(SelectedUnit).MdlPara
-                                    If ignore.PositionNo = a + 1 Then
+                                For Each mdl In Units(SelectedUnit).MdlPara
+                                    If mdl.PositionNo = a + 1 Then
                                         varTemp = varTemp + 1
                                         varStr = Split(DataGridView1.Item("Col_Val", varTemp).Value, ",")
                                         If UBound(varStr) <> 2 Then
@@ -343,12 +343,12 @@ Partial Public Class Form1
                                         Else
                                             varPara = 0
                                             For b = 0 To 2
-                                                ignore.PositionWeight(b) = CDbl(varStr(b))
-                                                If ignore.PositionWeight(b) < 0 Then
-                                                    ignore.PositionWeight(b) = 0
+                                                mdl.PositionWeight(b) = CDbl(varStr(b))
+                                                If mdl.PositionWeight(b) < 0 Then
+                                                    mdl.PositionWeight(b) = 0
                                                     ShowMsg(vbCrLf & "Improper format of line " & CStr(varTemp + 1))
                                                 End If
-                                                varPara = varPara + ignore.PositionWeight(b)
+                                                varPara = varPara + mdl.PositionWeight(b)
                                             Next
                                             ' And binds tighter than Or: the three weights are
                                             ' accepted when they sum to 100 within 0.01, or when

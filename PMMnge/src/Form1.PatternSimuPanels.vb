@@ -112,8 +112,8 @@ Partial Public Class Form1
         Dim r As Integer
         Dim i As Integer
         Dim iOut As Integer
-        Dim iCol As Boolean = False
-        Dim tempNum As Integer = 6
+        Dim altBand As Boolean = False
+        Dim rowsPerTag As Integer = 6
         ' rowCount must be set before any Item call, since each index below has to exist in the
         ' grid.
         Dim rowCount As Integer
@@ -123,7 +123,7 @@ Partial Public Class Form1
             ' Two header rows come first, then six rows per output tag. For example, NumOut = 3
             ' gives 2 + 3 * 6 = 20 rows. A negative NumOut makes this assignment throw, and the
             ' catch below handles it.
-            rowCount = 2 + Units(CInt(iUnit)).MdlPara(iApp).NumOut * tempNum
+            rowCount = 2 + Units(CInt(iUnit)).MdlPara(iApp).NumOut * rowsPerTag
             DataGridView1.RowCount = rowCount
 
             For r = 0 To rowCount - 1 Step 1
@@ -151,42 +151,42 @@ Partial Public Class Form1
 
             For iOut = 0 To Units(CInt(iUnit)).MdlPara(iApp).NumOut - 1 Step 1
 
-                For i = 0 To tempNum - 1 Step 1
+                For i = 0 To rowsPerTag - 1 Step 1
 
-                    ' SimuDesc must hold at least tempNum (6) entries.
-                    DataGridView1.Item("Col_Desc", 2 + iOut * tempNum + i).Value = SimuDesc(i)
+                    ' SimuDesc must hold at least rowsPerTag (6) entries.
+                    DataGridView1.Item("Col_Desc", 2 + iOut * rowsPerTag + i).Value = SimuDesc(i)
 
-                    If iCol = False Then
-                        DataGridView1.Item("Col_Desc", 2 + iOut * tempNum + i).Style.BackColor = Color.PaleGreen
-                        DataGridView1.Item("Col_Val", 2 + iOut * tempNum + i).Style.BackColor = Color.PaleGreen
-                        DataGridView1.Item("Col_No", 2 + iOut * tempNum + i).Style.BackColor = Color.PaleGreen
+                    If altBand = False Then
+                        DataGridView1.Item("Col_Desc", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.PaleGreen
+                        DataGridView1.Item("Col_Val", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.PaleGreen
+                        DataGridView1.Item("Col_No", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.PaleGreen
                     Else
-                        DataGridView1.Item("Col_Desc", 2 + iOut * tempNum + i).Style.BackColor = Color.LightGoldenrodYellow
-                        DataGridView1.Item("Col_Val", 2 + iOut * tempNum + i).Style.BackColor = Color.LightGoldenrodYellow
-                        DataGridView1.Item("Col_No", 2 + iOut * tempNum + i).Style.BackColor = Color.LightGoldenrodYellow
+                        DataGridView1.Item("Col_Desc", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.LightGoldenrodYellow
+                        DataGridView1.Item("Col_Val", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.LightGoldenrodYellow
+                        DataGridView1.Item("Col_No", 2 + iOut * rowsPerTag + i).Style.BackColor = Color.LightGoldenrodYellow
                     End If
 
                     ' The first row of each block shows SimuDesc(0) followed by the 1-based tag
                     ' number, so iOut = 2 is labelled with "3".
-                    DataGridView1.Item("Col_Desc", 2 + iOut * tempNum).Value = SimuDesc(0) & (iOut + 1).ToString
+                    DataGridView1.Item("Col_Desc", 2 + iOut * rowsPerTag).Value = SimuDesc(0) & (iOut + 1).ToString
 
                 Next
 
                 ' The tag name row of each block is read-only. The next five rows hold the
                 ' editable simulation settings, in the same order as SimuDesc.
-                DataGridView1.Item("Col_Val", 2 + iOut * tempNum).Value = Units(CInt(iUnit)).MdlPara(iApp).TagOut(iOut)
-                DataGridView1.Item("Col_Val", 2 + iOut * tempNum).Style.ForeColor = Color.DimGray
-                DataGridView1.Item("Col_Val", 2 + iOut * tempNum).ReadOnly = True
+                DataGridView1.Item("Col_Val", 2 + iOut * rowsPerTag).Value = Units(CInt(iUnit)).MdlPara(iApp).TagOut(iOut)
+                DataGridView1.Item("Col_Val", 2 + iOut * rowsPerTag).Style.ForeColor = Color.DimGray
+                DataGridView1.Item("Col_Val", 2 + iOut * rowsPerTag).ReadOnly = True
                 ' The value is cut to its first 8 characters, not rounded. For example, 3.14159265
                 ' shows as "3.141592".
-                DataGridView1.Item("Col_Val", 3 + iOut * tempNum).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuAmp(iOut).ToString, 8)
-                DataGridView1.Item("Col_Val", 4 + iOut * tempNum).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuPeriod(iOut).ToString, 8)
-                DataGridView1.Item("Col_Val", 5 + iOut * tempNum).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuPhase(iOut).ToString, 8)
-                DataGridView1.Item("Col_Val", 6 + iOut * tempNum).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuNoise(iOut).ToString, 8)
-                DataGridView1.Item("Col_Val", 7 + iOut * tempNum).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuAmpLo(iOut).ToString, 8)
+                DataGridView1.Item("Col_Val", 3 + iOut * rowsPerTag).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuAmp(iOut).ToString, 8)
+                DataGridView1.Item("Col_Val", 4 + iOut * rowsPerTag).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuPeriod(iOut).ToString, 8)
+                DataGridView1.Item("Col_Val", 5 + iOut * rowsPerTag).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuPhase(iOut).ToString, 8)
+                DataGridView1.Item("Col_Val", 6 + iOut * rowsPerTag).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuNoise(iOut).ToString, 8)
+                DataGridView1.Item("Col_Val", 7 + iOut * rowsPerTag).Value = Strings.Left(Units(CInt(iUnit)).MdlPara(iApp).SimuAmpLo(iOut).ToString, 8)
 
                 ' Alternates the band colour per tag block, so neighbouring tags are told apart.
-                iCol = Not iCol
+                altBand = Not altBand
             Next
 
         Catch ex As Exception
@@ -211,19 +211,19 @@ Partial Public Class Form1
     End Sub
 
     ''' <summary>
-    ''' Rebuilds all per-tag arrays of the selected unit and application at length TempI and fills
-    ''' in defaults. Any exception is swallowed, so arrays after the failing ReDim keep their
+    ''' Rebuilds all per-tag arrays of the selected unit and application at length numTags and
+    ''' fills in defaults. Any exception is swallowed, so arrays after the failing ReDim keep their
     ''' previous sizes.
     ''' </summary>
-    Private Sub reinitModlPara(TempI As Integer)
+    Private Sub reinitModlPara(numTags As Integer)
 
         Dim i As Integer
         Try
 
             ' NumInput is forced equal to NumOut. The input-array loop below runs up to NumOut -
             ' 1, so this equality keeps its indexes in range.
-            Units(SelectedUnit).MdlPara(SelectedApp).NumOut = TempI
-            Units(SelectedUnit).MdlPara(SelectedApp).NumInput = TempI
+            Units(SelectedUnit).MdlPara(SelectedApp).NumOut = numTags
+            Units(SelectedUnit).MdlPara(SelectedApp).NumInput = numTags
 
             ' ReDim without Preserve discards every stored value in these arrays. When NumOut is 0
             ' the upper bound is -1 and each array becomes empty.

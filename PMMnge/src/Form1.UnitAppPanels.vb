@@ -16,37 +16,37 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub InitMainContentPanel()
         Dim unit, app As Integer
-        Dim iny As Integer
+        Dim row As Integer
 
         ' Rows up to index 29 are written below, so MainDesc must have at least 30 entries.
         DataGridView1.RowCount = UBound(MainDesc) + 1
 
         ' Rows are reused from one panel to the next, so every row's colours and ReadOnly flag are
         ' reset here; without this, locks from the previous panel would stay on.
-        For unit = 0 To DataGridView1.RowCount - 1
-            DataGridView1.Item("Col_No", unit).Style.BackColor = Color.White
-            DataGridView1.Item("Col_Desc", unit).Style.BackColor = Color.White
-            DataGridView1.Item("Col_Val", unit).Style.BackColor = Color.White
-            DataGridView1.Item("Col_Val", unit).Style.ForeColor = Color.Blue
-            DataGridView1.Item("Col_Val", unit).ReadOnly = False
+        For row = 0 To DataGridView1.RowCount - 1
+            DataGridView1.Item("Col_No", row).Style.BackColor = Color.White
+            DataGridView1.Item("Col_Desc", row).Style.BackColor = Color.White
+            DataGridView1.Item("Col_Val", row).Style.BackColor = Color.White
+            DataGridView1.Item("Col_Val", row).Style.ForeColor = Color.Blue
+            DataGridView1.Item("Col_Val", row).ReadOnly = False
 
-            DataGridView1.Item("Col_No", unit).Value = unit + 1
-            DataGridView1.Item("Col_Desc", unit).Value = MainDesc(unit)
+            DataGridView1.Item("Col_No", row).Value = row + 1
+            DataGridView1.Item("Col_Desc", row).Value = MainDesc(row)
 
-        Next unit
+        Next row
 
         'disable certain entries
         DataGridView1.Item("Col_Val", 3).Style.ForeColor = Color.DimGray
         DataGridView1.Item("Col_Val", 3).ReadOnly = True
 
-        For iny = 6 To 9
-            DataGridView1.Item("Col_Val", iny).Style.ForeColor = Color.DimGray
-            DataGridView1.Item("Col_Val", iny).ReadOnly = True
+        For row = 6 To 9
+            DataGridView1.Item("Col_Val", row).Style.ForeColor = Color.DimGray
+            DataGridView1.Item("Col_Val", row).ReadOnly = True
         Next
 
-        For iny = 15 To 28
-            DataGridView1.Item("Col_Val", iny).Style.ForeColor = Color.DimGray
-            DataGridView1.Item("Col_Val", iny).ReadOnly = True
+        For row = 15 To 28
+            DataGridView1.Item("Col_Val", row).Style.ForeColor = Color.DimGray
+            DataGridView1.Item("Col_Val", row).ReadOnly = True
         Next
 
         ' These totals are shared fields; zeroing them keeps a repeated call from adding onto the
