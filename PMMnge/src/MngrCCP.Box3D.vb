@@ -319,7 +319,7 @@ Partial Public Class MngrCCP
         ' Moves a point around an ellipse with semi-axes xLength by yLength while keeping it on
         ' the smaller, similar ellipse through it. xLengthPnt and yLengthPnt are the drawn
         ' semi-axes in pixels, so the turn follows the on-screen shape rather than the data shape.
-        Dim kaitaShixin As Double
+        Dim eccAngle As Double
         Dim c, a, b, d, i, j As Double
         Dim qudrant As Integer = 0
         Dim m, n, k1, k2, t1, t2 As Double
@@ -387,19 +387,19 @@ Partial Public Class MngrCCP
             n = 0
             a = Atan2(y_orig, x_orig)
             'calculate tangent = b/a
-            kaitaShixin = calcEccAng(a, r_orig / s_orig)
+            eccAngle = calcEccAng(a, r_orig / s_orig)
             ' b and c are the semi-axes of the ellipse through the point that is similar to the
             ' outer one. Near an eccentric angle of 0° or 90°, x/cos or y/sin would divide by
             ' almost zero, so that semi-axis is taken from the other through the aspect ratio.
-            If Abs(Cos(kaitaShixin)) < 0.0001 Then
+            If Abs(Cos(eccAngle)) < 0.0001 Then
                 c = Abs(y_orig)
                 b = c * r_orig / s_orig
-            ElseIf Abs(Cos(kaitaShixin)) > 0.9999 Then
+            ElseIf Abs(Cos(eccAngle)) > 0.9999 Then
                 b = Abs(x_orig)
                 c = b * s_orig / r_orig
             Else
-                b = Abs(x_orig / Cos(kaitaShixin))
-                c = Abs(y_orig / Sin(kaitaShixin))
+                b = Abs(x_orig / Cos(eccAngle))
+                c = Abs(y_orig / Sin(eccAngle))
             End If
 
             'In which quadrant is a

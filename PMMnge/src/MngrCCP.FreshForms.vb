@@ -7,8 +7,8 @@ Partial Public Class MngrCCP
 
     Private Sub FreshForm3()
         Dim iWB_Preset As Integer
-        Dim iWB_ValueH3 As Integer
-        Dim iWB_ValueL3 As Integer
+        Dim iWB_Value As Integer
+        Dim iWB_Sum As Integer
         Dim iDBcP_StndBy As Integer
         Dim ObjValue As Object
         Dim sWBcP_StndBy As String = ""
@@ -61,40 +61,40 @@ Partial Public Class MngrCCP
             If ObjValue Is Nothing Then
                 ' A missing tag counts as -99 in both the running sum and the displayed text, so a
                 ' failed read shows up in the numbers instead of being hidden.
-                iWB_ValueL3 = -99
-                sWBcP_StndBy = iWB_ValueL3.ToString
+                iWB_Sum = -99
+                sWBcP_StndBy = iWB_Sum.ToString
             Else
-                iWB_ValueL3 = ObjValue(0)
+                iWB_Sum = ObjValue(0)
                 sWBcP_StndBy = ObjValue(0)
             End If
 
             ObjValue = AxDbCommOcxFC71.GetData(Units(CurrentUnitNo).UnitName & "\" & "WB_STATUS.H5")
             If ObjValue Is Nothing Then
-                iWB_ValueH3 = -99
-                ' iWB_ValueL3 is reused as a running total of L3 + H5 + L4, and iWB_ValueH3 only
+                iWB_Value = -99
+                ' iWB_Sum starts as L3 and runs on as the total of L3 + H5 + L4, and iWB_Value
                 ' holds the current term.
-                iWB_ValueL3 = iWB_ValueH3 + iWB_ValueL3
+                iWB_Sum = iWB_Value + iWB_Sum
                 sWBcP_StndBy = sWBcP_StndBy & "           " & "-99"
             Else
-                iWB_ValueH3 = ObjValue(0)
-                iWB_ValueL3 = iWB_ValueH3 + iWB_ValueL3
+                iWB_Value = ObjValue(0)
+                iWB_Sum = iWB_Value + iWB_Sum
                 sWBcP_StndBy = sWBcP_StndBy & "           " & ObjValue(0)
             End If
             ObjValue = AxDbCommOcxFC71.GetData(Units(CurrentUnitNo).UnitName & "\" & "WB_STATUS.L4")
             If ObjValue Is Nothing Then
-                iWB_ValueH3 = -99
-                iWB_ValueL3 = iWB_ValueH3 + iWB_ValueL3
+                iWB_Value = -99
+                iWB_Sum = iWB_Value + iWB_Sum
                 sWBcP_StndBy = sWBcP_StndBy & "       " & "-99"
             Else
-                iWB_ValueH3 = ObjValue(0)
-                iWB_ValueL3 = iWB_ValueH3 + iWB_ValueL3
+                iWB_Value = ObjValue(0)
+                iWB_Sum = iWB_Value + iWB_Sum
                 sWBcP_StndBy = sWBcP_StndBy & "       " & ObjValue(0)
             End If
 
             ' Standby count is NumMdl minus the three breaker counts. With NumMdl 10, L3 2, H5 1
             ' and L4 3, this is 10 - 6 = 4, shown as "4       2           1       3". If all three
             ' reads are missing, the sum is -297 and the count becomes NumMdl + 297.
-            iDBcP_StndBy = Units(CurrentUnitNo).NumMdl - iWB_ValueL3
+            iDBcP_StndBy = Units(CurrentUnitNo).NumMdl - iWB_Sum
 
             Label23_BrkDnAppNum.Text = iDBcP_StndBy.ToString & "       " & sWBcP_StndBy
 
@@ -189,7 +189,7 @@ Partial Public Class MngrCCP
 
     Private Sub FreshForm5()
         Dim AppName As String
-        Dim SkLvlPF As Integer
+        Dim trigNo As Integer
         Dim ObjValue As Object
         Dim sMdlName As String = ""
         Dim sOne As String
@@ -239,21 +239,21 @@ Partial Public Class MngrCCP
 
             ' TriggerNo is 1-based into TagOut. A value of 0 or one past the last output throws,
             ' and the labels after it are not refreshed.
-            SkLvlPF = Units(CurrentUnitNo).MdlPara(CurrentAppNo).TriggerNo
+            trigNo = Units(CurrentUnitNo).MdlPara(CurrentAppNo).TriggerNo
 
             'threshold of trigger value
             Label54_StupCond.Text = "Symbol tag of STUP status: " & _
-                            Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(SkLvlPF - 1) & "" & "   = "
+                            Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(trigNo - 1) & "" & "   = "
 
             Label50_Trigger.Text = "1. Threshold of STUP symbol " & _
-                            Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(SkLvlPF - 1) & "" & " >"
+                            Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(trigNo - 1) & "" & " >"
 
             ' Left cuts the text rather than rounding. For example, 12.34567 shows as "12.345" and
             ' -1.234567 as "-1.234".
             TextBox1_Trigger.Text = Microsoft.VisualBasic.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo). _
                             TriggerVal.ToString, 6)
 
-            ObjValue = AxDbCommOcxFC71.GetData(Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(SkLvlPF - 1))
+            ObjValue = AxDbCommOcxFC71.GetData(Units(CurrentUnitNo).MdlPara(CurrentAppNo).TagOut(trigNo - 1))
             If ObjValue Is Nothing Then
                 ' The integer -999 is converted to the string "-999" and stands for a missing
                 ' read.

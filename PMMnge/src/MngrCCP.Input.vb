@@ -12,8 +12,8 @@ Partial Public Class MngrCCP
     ''' range flag/limits and optimum value, 4 delay and filters, 6 WMA).
     ''' </summary>
     Private Sub ReadDataGridViewInput()
-        Dim EnableEng As String
-        Dim EnableMLR As String
+        Dim OprLmtYN As String
+        Dim StdCode As String
 
         With Units(CurrentUnitNo).MdlPara(CurrentAppNo)
             .EnableROC(CurrentVarNo) = IIf(UCase(DataGridView2_input.Item(0, 0).Value) = "Y", "T", "F")
@@ -23,13 +23,13 @@ Partial Public Class MngrCCP
 
             .EngHiLmt(CurrentVarNo) = DataGridView2_input.Item(1, 1).Value
             .EngLoLmt(CurrentVarNo) = DataGridView2_input.Item(2, 1).Value
-            EnableMLR = UCase(DataGridView2_input.Item(3, 1).Value)
-            EnableEng = UCase(DataGridView2_input.Item(0, 2).Value)
+            StdCode = UCase(DataGridView2_input.Item(3, 1).Value)
+            OprLmtYN = UCase(DataGridView2_input.Item(0, 2).Value)
             ' Row 1 shows the standardization letter: any entry other than L, E or S is stored as
             ' "N", as in the application panel. Row 2 shows "Y" only for EnableOprLmt "T"; a flag
             ' the grid does not change keeps its stored value.
-            .EnableStandardization(CurrentVarNo) = IIf(EnableMLR <> "L" And EnableMLR <> "E" And EnableMLR <> "S", "N", EnableMLR)
-            If EnableEng = "Y" Then
+            .EnableStandardization(CurrentVarNo) = IIf(StdCode <> "L" And StdCode <> "E" And StdCode <> "S", "N", StdCode)
+            If OprLmtYN = "Y" Then
                 .EnableOprLmt(CurrentVarNo) = "T"
             ElseIf .EnableOprLmt(CurrentVarNo) = "T" Then
                 .EnableOprLmt(CurrentVarNo) = "F"

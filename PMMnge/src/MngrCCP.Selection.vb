@@ -11,7 +11,7 @@ Partial Public Class MngrCCP
     Private Sub FreshInputPara()
         Dim EnableROC As String
         Dim EnableOprLmt As String
-        Dim EnableEng As String
+        Dim OprLmtYN As String
         Dim EnableStandardization As String
 
         Try
@@ -43,14 +43,14 @@ Partial Public Class MngrCCP
             EnableOprLmt = Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableOprLmt(CurrentVarNo)
             EnableStandardization = Units(CurrentUnitNo).MdlPara(CurrentAppNo).EnableStandardization(CurrentVarNo)
             ' Column 3 of row 1 shows the standardization letter (N, L, E or S) that the loader, the
-            ' application panel and the saver keep. EnableEng is "Y" only for EnableOprLmt "T".
-            EnableEng = IIf(EnableOprLmt = "T", "Y", "N")
+            ' application panel and the saver keep. OprLmtYN is "Y" only for EnableOprLmt "T".
+            OprLmtYN = IIf(EnableOprLmt = "T", "Y", "N")
             DataGridView2_input.Item(1, 1).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).EngHiLmt(CurrentVarNo).ToString, 8)
             DataGridView2_input.Item(2, 1).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).EngLoLmt(CurrentVarNo).ToString, 8)
             DataGridView2_input.Item(3, 1).Value = EnableStandardization
 
             'Operating Range
-            DataGridView2_input.Item(0, 2).Value = EnableEng
+            DataGridView2_input.Item(0, 2).Value = OprLmtYN
             DataGridView2_input.Item(1, 2).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).OprHiLmt(CurrentVarNo).ToString, 8)
             DataGridView2_input.Item(2, 2).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).OprLoLmt(CurrentVarNo).ToString, 8)
             DataGridView2_input.Item(3, 2).Value = Strings.Left(Units(CurrentUnitNo).MdlPara(CurrentAppNo).OptVal(CurrentVarNo).ToString, 8)
@@ -228,9 +228,9 @@ Partial Public Class MngrCCP
     ''' </summary>
     ''' <remarks></remarks>
     Private Sub InitAppList()
-        Dim iApp As Integer
+        Dim appSts As Integer
         Dim iModel As Integer
-        Dim p1 As Object
+        Dim stsData As Object
         Dim tmparr() As String
         Dim StsString() As String
         StsString = {"N", "P", "A", "S"}
@@ -242,18 +242,18 @@ Partial Public Class MngrCCP
             ' "(A) Reactor".
             tmparr = Split(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_")
 
-            p1 = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
+            stsData = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
             ' A missing reading and any value outside 0..3 both become 3, so StsString is never
             ' indexed out of range. The value is stored in Sts as well as shown.
-            If p1 Is Nothing Then
-                iApp = 3
+            If stsData Is Nothing Then
+                appSts = 3
             Else
-                iApp = p1(0)
+                appSts = stsData(0)
             End If
-            iApp = IIf(iApp > 3 Or iApp < 0, 3, iApp)
-            Units(CurrentUnitNo).MdlPara(iModel).Sts = iApp
+            appSts = IIf(appSts > 3 Or appSts < 0, 3, appSts)
+            Units(CurrentUnitNo).MdlPara(iModel).Sts = appSts
 
-            ComboBox4_App.Items.Add("(" & StsString(iApp) & ") " + tmparr(1))
+            ComboBox4_App.Items.Add("(" & StsString(appSts) & ") " + tmparr(1))
         Next
         ' The list was just cleared, so this moves the index from -1 and runs
         ' ComboBox4_App_SelectedIndexChanged for the first model. With NumMdl 0 it throws.
@@ -306,9 +306,9 @@ Partial Public Class MngrCCP
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub ComboBox4_App_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComboBox4_App.DropDown
-        Dim iApp As Integer
+        Dim appSts As Integer
         Dim iModel As Integer
-        Dim p1 As Object
+        Dim stsData As Object
         Dim tmparr() As String
         Dim StsString() As String
         StsString = {"N", "P", "A", "S"}
@@ -316,18 +316,18 @@ Partial Public Class MngrCCP
         For iModel = 0 To Units(CurrentUnitNo).NumMdl - 1
             tmparr = Split(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_")
 
-            p1 = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
-            If p1 Is Nothing Then
-                iApp = 3
+            stsData = AxDbCommOcxFC71.GetData(Replace(Units(CurrentUnitNo).MdlPara(iModel).NameMdl, "_", "\") + "_STATUS.PV")
+            If stsData Is Nothing Then
+                appSts = 3
             Else
-                iApp = p1(0)
+                appSts = stsData(0)
             End If
-            iApp = IIf(iApp > 3 Or iApp < 0, 3, iApp)
-            Units(CurrentUnitNo).MdlPara(iModel).Sts = iApp
+            appSts = IIf(appSts > 3 Or appSts < 0, 3, appSts)
+            Units(CurrentUnitNo).MdlPara(iModel).Sts = appSts
 
             ' Labels are rewritten in place, so the list must hold exactly NumMdl items in model
             ' order, as InitAppList builds it.
-            ComboBox4_App.Items(iModel) = "(" & StsString(iApp) & ") " + tmparr(1)
+            ComboBox4_App.Items(iModel) = "(" & StsString(appSts) & ") " + tmparr(1)
         Next
     End Sub
 
