@@ -25,8 +25,8 @@ Partial Module PMMngeModule
         Dim j As Integer
 
         Dim myFileName As String = prjPath & "\" & Units(unitNo).MdlPara(mdlNo).NameMdl & ".mdl"
-        Dim Str1 As String = ""
-        Dim Str2 As String = ""
+        Dim HiFormat As String = ""
+        Dim LoFormat As String = ""
         Dim Value As Double
         Try
 
@@ -78,41 +78,41 @@ Partial Module PMMngeModule
 
                 Value = Math.Abs(Units(unitNo).MdlPara(mdlNo).AlmHigh(i))
 
-                ' Str1 and Str2 pick the decimals for the alarm limits. Whole numbers and values
-                ' above 100 get none. Example: AlmHigh 2.5 gives "f2" and "2.50"; AlmLow -0.25
+                ' HiFormat and LoFormat pick the decimals for the alarm limits. Whole numbers and
+                ' values above 100 get none. Example: AlmHigh 2.5 gives "f2" and "2.50"; AlmLow -0.25
                 ' gives "f3" and "-0.250".
                 If Value = Int(Value) Or Value > 100 Then
-                    Str1 = "f0"
+                    HiFormat = "f0"
                 End If
 
                 If Value > 0 And Value < 1 Then
-                    Str1 = "f3"
+                    HiFormat = "f3"
                 End If
 
                 If Value > 1 And Value < 10 Then
-                    Str1 = "f2"
+                    HiFormat = "f2"
                 End If
 
                 If Value > 10 And Value < 100 Then
-                    Str1 = "f1"
+                    HiFormat = "f1"
                 End If
 
                 Value = Math.Abs(Units(unitNo).MdlPara(mdlNo).AlmLow(i))
 
                 If Value = Int(Value) Or Value > 100 Then
-                    Str2 = "f0"
+                    LoFormat = "f0"
                 End If
 
                 If Value > 0 And Value < 1 Then
-                    Str2 = "f3"
+                    LoFormat = "f3"
                 End If
 
                 If Value > 1 And Value < 10 Then
-                    Str2 = "f2"
+                    LoFormat = "f2"
                 End If
 
                 If Value > 10 And Value < 100 Then
-                    Str2 = "f1"
+                    LoFormat = "f1"
                 End If
 
                 Dim HiStr As String
@@ -124,13 +124,13 @@ Partial Module PMMngeModule
                 If Units(unitNo).MdlPara(mdlNo).AlmHigh(i) >= 888888 Then
                     HiStr = "-"
                 Else
-                    HiStr = Units(unitNo).MdlPara(mdlNo).AlmHigh(i).ToString(Str1)
+                    HiStr = Units(unitNo).MdlPara(mdlNo).AlmHigh(i).ToString(HiFormat)
                 End If
 
                 If Units(unitNo).MdlPara(mdlNo).AlmLow(i) <= -888888 Then
                     LoStr = "-"
                 Else
-                    LoStr = Units(unitNo).MdlPara(mdlNo).AlmLow(i).ToString(Str2)
+                    LoStr = Units(unitNo).MdlPara(mdlNo).AlmLow(i).ToString(LoFormat)
                 End If
 
                 Dim CodeStr As String
@@ -280,7 +280,7 @@ Partial Module PMMngeModule
 
 
             Dim projPath As String
-            Dim projCfgName As String
+            Dim mdlPath As String
 
             Dim appPath As String
 
@@ -309,15 +309,15 @@ Partial Module PMMngeModule
 
             For Each srcAppPath As String In files
                 mySplit = Split(srcAppPath.Replace("/", "\"), "\")
-                projCfgName = appPath & "\" & mySplit(UBound(mySplit)) & "\MDL"
+                mdlPath = appPath & "\" & mySplit(UBound(mySplit)) & "\MDL"
 
                 ' MDL is created for every application folder, even when the source has no MDL
                 ' folder, so the backup keeps empty applications.
-                My.Computer.FileSystem.CreateDirectory(projCfgName)
+                My.Computer.FileSystem.CreateDirectory(mdlPath)
 
                 If Directory.Exists(srcAppPath & "\MDL") Then
                     For Each mdlFile As String In Directory.GetFiles(srcAppPath & "\MDL")
-                        File.Copy(mdlFile, projCfgName & "\" & Path.GetFileName(mdlFile), True)
+                        File.Copy(mdlFile, mdlPath & "\" & Path.GetFileName(mdlFile), True)
                     Next
                 End If
             Next
@@ -334,80 +334,80 @@ Partial Module PMMngeModule
 
     ' The default "TempSave" parameter of this function should be "False"
     Public Function SavePrj(ByVal prjPath As String, ByVal prjCfgName As String, ByVal prjName As String, ByVal TempSave As Boolean) As String
-        Dim myStr1 As String
-        Dim myStr2 As String
-        Dim ss As String = "ok"
+        Dim cfgFile As String
+        Dim savePath As String
+        Dim result As String = "ok"
         Dim tmpPath As String = StartupPath & "\Temp"
         ' Temp must exist before anything is written to it.
         If My.Computer.FileSystem.DirectoryExists(tmpPath) = False Then My.Computer.FileSystem.CreateDirectory(tmpPath)
         If TempSave = True Then
 
-            myStr2 = tmpPath
+            savePath = tmpPath
             Form1.ShowMsg(vbCrLf)
 
         Else
-            myStr2 = prjPath
+            savePath = prjPath
         End If
 
 
         Try
-            myStr1 = myStr2 & "\" & prjCfgName
+            cfgFile = savePath & "\" & prjCfgName
 
             If TempSave = False Then
                 ' The default name blocks only real saves. Temp saves made while removing items
                 ' still go through.
                 If prjName = "NewPrj" Then
                     MsgBox("Please modify project name and save it again. ", MsgBoxStyle.Information, "GALLENEX save prject")
-                    ss = "nothing saved"
+                    result = "nothing saved"
                     Exit Try
                 End If
             End If
-            Form1.ShowMsg("Saving project " & myStr1 & " ...")
+            Form1.ShowMsg("Saving project " & cfgFile & " ...")
 
             Dim myFileContents As String = "PRJNAME=" & prjName & vbCrLf & "PMDCNAME=" & PMDataCollectCfgName & vbCrLf & "PMPEGNAME=" & PMPtnEngineCfgName & vbCrLf & "PMPEXPNAME=" & PMPtnExpertCfgName & vbCrLf & "PMPRTNAME=" & PMPtnRateCfgName & vbCrLf & "PMPSMNAME=" & PMPtnSimuCfgName & vbCrLf & vbCrLf & vbCrLf
 
             ' The main file is written first. A failing part stops the remaining parts, so the
             ' main file and earlier parts may already be overwritten.
-            My.Computer.FileSystem.WriteAllText(myStr1, myFileContents, False, System.Text.Encoding.UTF8)
+            My.Computer.FileSystem.WriteAllText(cfgFile, myFileContents, False, System.Text.Encoding.UTF8)
 
-            If DataCollectSave(myStr2, PMDataCollectCfgName) = False Then
-                ss = "DataCollect error"
+            If DataCollectSave(savePath, PMDataCollectCfgName) = False Then
+                result = "DataCollect error"
                 Exit Try
             End If
 
-            If PatternEngSave(myStr2, PMPtnEngineCfgName) = False Then
-                ss = "PtnEngine error"
+            If PatternEngSave(savePath, PMPtnEngineCfgName) = False Then
+                result = "PtnEngine error"
                 Exit Try
             End If
 
-            If PatternExptSave(myStr2, PMPtnExpertCfgName) = False Then
-                ss = "PtnExpert error"
+            If PatternExptSave(savePath, PMPtnExpertCfgName) = False Then
+                result = "PtnExpert error"
                 Exit Try
             End If
 
-            If PatternRateSave(myStr2, PMPtnRateCfgName) = False Then
-                ss = "PtnRate error"
+            If PatternRateSave(savePath, PMPtnRateCfgName) = False Then
+                result = "PtnRate error"
                 Exit Try
             End If
 
-            If PatternSimuSave(myStr2, PMPtnSimuCfgName) = False Then
-                ss = "PtnSimu error"
+            If PatternSimuSave(savePath, PMPtnSimuCfgName) = False Then
+                result = "PtnSimu error"
                 Exit Try
             End If
 
 
         Catch ex As Exception
-            ss = "Unknown error"
+            result = "Unknown error"
         End Try
 
-        If ss = "ok" Then
-            Form1.ShowMsg("Project " & myStr2 & "\" & prjCfgName & " saved Done.")
+        If result = "ok" Then
+            Form1.ShowMsg("Project " & savePath & "\" & prjCfgName & " saved Done.")
         Else
-            Form1.ShowMsg("Project " & myStr2 & "\" & prjCfgName & " NOT saved. Exec. Code : " & ss)
+            Form1.ShowMsg("Project " & savePath & "\" & prjCfgName & " NOT saved. Exec. Code : " & result)
         End If
         ' Returns "ok" only on full success. Otherwise it returns "nothing saved" or "<part>
         ' error", and callers test for "ok".
-        Return ss
+        Return result
 
 
     End Function
@@ -460,7 +460,7 @@ Partial Module PMMngeModule
 
             Dim myStr As String
             Dim mySubLines() As String
-            Dim myPtnName As String
+            Dim myUnitName As String
 
             Dim myUnit As Integer
             Dim myMdl As Integer
@@ -471,12 +471,12 @@ Partial Module PMMngeModule
                 myStr = Mid(myLines(ListNo + myLine), 6)
                 myLine = myLine + 1
                 mySubLines = Split(myStr, "_")
-                myPtnName = mySubLines(0)
+                myUnitName = mySubLines(0)
                 Dim MdlNam As String = myStr
                 myUnit = -1
                 myMdl = -1
                 For j = 0 To NumUnit - 1
-                    If myPtnName = Units(ActUnit(j)).UnitName Then
+                    If myUnitName = Units(ActUnit(j)).UnitName Then
                         myUnit = ActUnit(j)
                         For k = 0 To Units(myUnit).NumMdl - 1
                             If MdlNam = Units(myUnit).MdlPara(k).NameMdl Then

@@ -6,7 +6,7 @@ Partial Module PMMngeModule
     Public Sub PatternRateLoad(FileName As String)
 
         Dim UnitCount As Integer
-        Dim ShiftCount As Integer
+        Dim idx As Integer
         Dim strRdLine As String
         Dim LineCount As Integer = 0
         Dim NumLine As Integer
@@ -43,23 +43,23 @@ Partial Module PMMngeModule
                 ' An unmatched unit name leaves -1, and indexing Units(-1) raises an exception, so
                 ' the Catch ends the whole load. Units already read keep their new values.
                 intUnitNo = -1
-                For ShiftCount = 0 To NumUnit - 1
-                    If tmpName = Units(ActUnit(ShiftCount)).UnitName Then
-                        intUnitNo = ActUnit(ShiftCount)
+                For idx = 0 To NumUnit - 1
+                    If tmpName = Units(ActUnit(idx)).UnitName Then
+                        intUnitNo = ActUnit(idx)
                         Exit For
                     End If
-                Next ShiftCount
+                Next idx
 
                 Units(intUnitNo).UnitDesc = strTmp(1)
                 ' ReDim discards earlier values. Every model starts as identity-mapped at position
                 ' 1 with three weights, and only the assessed models are overwritten below.
                 ReDim Units(intUnitNo).AssessedMdlNo(Units(intUnitNo).NumMdl - 1)
-                For ShiftCount = 0 To Units(intUnitNo).NumMdl - 1
-                    Units(intUnitNo).AssessedMdlNo(ShiftCount) = ShiftCount
+                For idx = 0 To Units(intUnitNo).NumMdl - 1
+                    Units(intUnitNo).AssessedMdlNo(idx) = idx
                     ' MdlPara must already hold NumMdl entries.
-                    Units(intUnitNo).MdlPara(ShiftCount).PositionNo = 1
-                    ReDim Units(intUnitNo).MdlPara(ShiftCount).PositionWeight(2)
-                Next ShiftCount
+                    Units(intUnitNo).MdlPara(idx).PositionNo = 1
+                    ReDim Units(intUnitNo).MdlPara(idx).PositionWeight(2)
+                Next idx
 
                 strRdLine = Mid(strLine(NumLine + LineCount), 14)
                 LineCount = LineCount + 1
@@ -82,9 +82,9 @@ Partial Module PMMngeModule
                     ' If no model name matches, AssessedMdlNo(intMdlCount) keeps the value
                     ' intMdlCount set by the reset above, so the parameters land on the model at
                     ' that index.
-                    For ShiftCount = 0 To Units(intUnitNo).NumMdl - 1
-                        If tmpName = Units(intUnitNo).MdlPara(ShiftCount).NameMdl Then
-                            Units(intUnitNo).AssessedMdlNo(intMdlCount) = ShiftCount
+                    For idx = 0 To Units(intUnitNo).NumMdl - 1
+                        If tmpName = Units(intUnitNo).MdlPara(idx).NameMdl Then
+                            Units(intUnitNo).AssessedMdlNo(intMdlCount) = idx
                             Exit For
                         End If
                     Next
@@ -169,9 +169,9 @@ Partial Module PMMngeModule
                 ' CDate and CDbl parse with the current culture, so the file must match the
                 ' regional settings of the machine reading it.
                 Units(intUnitNo).ShiftStartDate = CDate(strTmp(1))
-                For ShiftCount = 0 To Units(intUnitNo).NumShiftPerDay - 1
-                    Units(intUnitNo).ShiftLength(ShiftCount) = CDbl(strTmp(ShiftCount + 2))
-                Next ShiftCount
+                For idx = 0 To Units(intUnitNo).NumShiftPerDay - 1
+                    Units(intUnitNo).ShiftLength(idx) = CDbl(strTmp(idx + 2))
+                Next idx
 
                 ' This line has no key. Each entry is a 1-based group number, so with groups A,B,C
                 ' the line "2,1,3" gives B,A,C. A 0 or a number above NumGrp raises.
