@@ -267,7 +267,7 @@ Partial Class MngrCCP
         Me.Label3.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.Location = New System.Drawing.Point(0, 614)
         Me.Label3.Name = "Label3"
-        Me.Label3.Size = New System.Drawing.Size(183, XbiasRight)
+        Me.Label3.Size = New System.Drawing.Size(183, 18)
         Me.Label3.TabIndex = 76
         Me.Label3.Text = "-----------------------------------"
         '
@@ -318,7 +318,7 @@ Partial Class MngrCCP
         Me.PictureBox28_WB_grn.Image = CType(resources.GetObject("PictureBox28_WB_grn.Image"), System.Drawing.Image)
         Me.PictureBox28_WB_grn.Location = New System.Drawing.Point(90, 363)
         Me.PictureBox28_WB_grn.Name = "PictureBox28_WB_grn"
-        Me.PictureBox28_WB_grn.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox28_WB_grn.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox28_WB_grn.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox28_WB_grn.TabIndex = 69
         Me.PictureBox28_WB_grn.TabStop = False
@@ -329,7 +329,7 @@ Partial Class MngrCCP
         Me.PictureBox27_WB_yel.Image = CType(resources.GetObject("PictureBox27_WB_yel.Image"), System.Drawing.Image)
         Me.PictureBox27_WB_yel.Location = New System.Drawing.Point(90, 363)
         Me.PictureBox27_WB_yel.Name = "PictureBox27_WB_yel"
-        Me.PictureBox27_WB_yel.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox27_WB_yel.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox27_WB_yel.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox27_WB_yel.TabIndex = 68
         Me.PictureBox27_WB_yel.TabStop = False
@@ -340,7 +340,7 @@ Partial Class MngrCCP
         Me.PictureBox23_DB_Yel.Image = CType(resources.GetObject("PictureBox23_DB_Yel.Image"), System.Drawing.Image)
         Me.PictureBox23_DB_Yel.Location = New System.Drawing.Point(19, 363)
         Me.PictureBox23_DB_Yel.Name = "PictureBox23_DB_Yel"
-        Me.PictureBox23_DB_Yel.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox23_DB_Yel.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox23_DB_Yel.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox23_DB_Yel.TabIndex = 67
         Me.PictureBox23_DB_Yel.TabStop = False
@@ -351,7 +351,7 @@ Partial Class MngrCCP
         Me.PictureBox25_DB_Grn.Image = CType(resources.GetObject("PictureBox25_DB_Grn.Image"), System.Drawing.Image)
         Me.PictureBox25_DB_Grn.Location = New System.Drawing.Point(19, 363)
         Me.PictureBox25_DB_Grn.Name = "PictureBox25_DB_Grn"
-        Me.PictureBox25_DB_Grn.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox25_DB_Grn.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox25_DB_Grn.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox25_DB_Grn.TabIndex = 65
         Me.PictureBox25_DB_Grn.TabStop = False
@@ -392,7 +392,7 @@ Partial Class MngrCCP
         Me.PictureBox9_AppMdlSts_grn.Image = CType(resources.GetObject("PictureBox9_AppMdlSts_grn.Image"), System.Drawing.Image)
         Me.PictureBox9_AppMdlSts_grn.Location = New System.Drawing.Point(13, 537)
         Me.PictureBox9_AppMdlSts_grn.Name = "PictureBox9_AppMdlSts_grn"
-        Me.PictureBox9_AppMdlSts_grn.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox9_AppMdlSts_grn.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox9_AppMdlSts_grn.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox9_AppMdlSts_grn.TabIndex = 35
         Me.PictureBox9_AppMdlSts_grn.TabStop = False
@@ -423,7 +423,7 @@ Partial Class MngrCCP
         Me.PictureBox11_AppMdlSts_gry.Image = CType(resources.GetObject("PictureBox11_AppMdlSts_gry.Image"), System.Drawing.Image)
         Me.PictureBox11_AppMdlSts_gry.Location = New System.Drawing.Point(13, 537)
         Me.PictureBox11_AppMdlSts_gry.Name = "PictureBox11_AppMdlSts_gry"
-        Me.PictureBox11_AppMdlSts_gry.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox11_AppMdlSts_gry.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox11_AppMdlSts_gry.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox11_AppMdlSts_gry.TabIndex = 25
         Me.PictureBox11_AppMdlSts_gry.TabStop = False
@@ -504,7 +504,7 @@ Partial Class MngrCCP
         Me.Label60.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label60.Location = New System.Drawing.Point(0, 468)
         Me.Label60.Name = "Label60"
-        Me.Label60.Size = New System.Drawing.Size(183, XbiasRight)
+        Me.Label60.Size = New System.Drawing.Size(183, 18)
         Me.Label60.TabIndex = 55
         Me.Label60.Text = "-----------------------------------"
         '
@@ -514,7 +514,7 @@ Partial Class MngrCCP
         Me.Label59.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label59.Location = New System.Drawing.Point(2, 82)
         Me.Label59.Name = "Label59"
-        Me.Label59.Size = New System.Drawing.Size(183, XbiasRight)
+        Me.Label59.Size = New System.Drawing.Size(183, 18)
         Me.Label59.TabIndex = 54
         Me.Label59.Text = "-----------------------------------"
         '
@@ -776,7 +776,7 @@ Partial Class MngrCCP
         Me.Label2_prjTitle.Font = New System.Drawing.Font("Arial", 11.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label2_prjTitle.Location = New System.Drawing.Point(375, 10)
         Me.Label2_prjTitle.Name = "Label2_prjTitle"
-        Me.Label2_prjTitle.Size = New System.Drawing.Size(256, XbiasRight)
+        Me.Label2_prjTitle.Size = New System.Drawing.Size(256, 18)
         Me.Label2_prjTitle.TabIndex = 0
         Me.Label2_prjTitle.Text = "FCC Unit Advanced Pattern System"
         '
@@ -935,7 +935,7 @@ Partial Class MngrCCP
         Me.Label5.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label5.Location = New System.Drawing.Point(-2, 483)
         Me.Label5.Name = "Label5"
-        Me.Label5.Size = New System.Drawing.Size(638, XbiasRight)
+        Me.Label5.Size = New System.Drawing.Size(638, 18)
         Me.Label5.TabIndex = 63
         Me.Label5.Text = "------------------------------------------------------------------------------" & _
             "------------------------------------------------"
@@ -1005,7 +1005,7 @@ Partial Class MngrCCP
         Me.Label46.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label46.Location = New System.Drawing.Point(-2, 297)
         Me.Label46.Name = "Label46"
-        Me.Label46.Size = New System.Drawing.Size(638, XbiasRight)
+        Me.Label46.Size = New System.Drawing.Size(638, 18)
         Me.Label46.TabIndex = 55
         Me.Label46.Text = "------------------------------------------------------------------------------" & _
             "------------------------------------------------"
@@ -1016,7 +1016,7 @@ Partial Class MngrCCP
         Me.TextBox1_X.Location = New System.Drawing.Point(532, 538)
         Me.TextBox1_X.Name = "TextBox1_X"
         Me.TextBox1_X.Size = New System.Drawing.Size(104, 22)
-        Me.TextBox1_X.TabIndex = YbiasTop
+        Me.TextBox1_X.TabIndex = 26
         Me.TextBox1_X.Text = "100"
         '
         'PictureBox15_SSInd_yel
@@ -1025,7 +1025,7 @@ Partial Class MngrCCP
         Me.PictureBox15_SSInd_yel.Image = CType(resources.GetObject("PictureBox15_SSInd_yel.Image"), System.Drawing.Image)
         Me.PictureBox15_SSInd_yel.Location = New System.Drawing.Point(35, 166)
         Me.PictureBox15_SSInd_yel.Name = "PictureBox15_SSInd_yel"
-        Me.PictureBox15_SSInd_yel.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox15_SSInd_yel.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox15_SSInd_yel.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox15_SSInd_yel.TabIndex = 36
         Me.PictureBox15_SSInd_yel.TabStop = False
@@ -1046,7 +1046,7 @@ Partial Class MngrCCP
         Me.PictureBox16_SSInd_Red.Image = CType(resources.GetObject("PictureBox16_SSInd_Red.Image"), System.Drawing.Image)
         Me.PictureBox16_SSInd_Red.Location = New System.Drawing.Point(35, 166)
         Me.PictureBox16_SSInd_Red.Name = "PictureBox16_SSInd_Red"
-        Me.PictureBox16_SSInd_Red.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox16_SSInd_Red.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox16_SSInd_Red.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox16_SSInd_Red.TabIndex = 35
         Me.PictureBox16_SSInd_Red.TabStop = False
@@ -1077,7 +1077,7 @@ Partial Class MngrCCP
         Me.PictureBox17_SSInd_Grn.Image = CType(resources.GetObject("PictureBox17_SSInd_Grn.Image"), System.Drawing.Image)
         Me.PictureBox17_SSInd_Grn.Location = New System.Drawing.Point(35, 166)
         Me.PictureBox17_SSInd_Grn.Name = "PictureBox17_SSInd_Grn"
-        Me.PictureBox17_SSInd_Grn.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox17_SSInd_Grn.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox17_SSInd_Grn.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox17_SSInd_Grn.TabIndex = 34
         Me.PictureBox17_SSInd_Grn.TabStop = False
@@ -1098,7 +1098,7 @@ Partial Class MngrCCP
         Me.PictureBox12_PtnInd_Yel.Image = CType(resources.GetObject("PictureBox12_PtnInd_Yel.Image"), System.Drawing.Image)
         Me.PictureBox12_PtnInd_Yel.Location = New System.Drawing.Point(36, 86)
         Me.PictureBox12_PtnInd_Yel.Name = "PictureBox12_PtnInd_Yel"
-        Me.PictureBox12_PtnInd_Yel.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox12_PtnInd_Yel.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox12_PtnInd_Yel.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox12_PtnInd_Yel.TabIndex = 33
         Me.PictureBox12_PtnInd_Yel.TabStop = False
@@ -1158,7 +1158,7 @@ Partial Class MngrCCP
         Me.PictureBox13_PtnIndRed.Image = CType(resources.GetObject("PictureBox13_PtnIndRed.Image"), System.Drawing.Image)
         Me.PictureBox13_PtnIndRed.Location = New System.Drawing.Point(37, 86)
         Me.PictureBox13_PtnIndRed.Name = "PictureBox13_PtnIndRed"
-        Me.PictureBox13_PtnIndRed.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox13_PtnIndRed.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox13_PtnIndRed.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox13_PtnIndRed.TabIndex = 32
         Me.PictureBox13_PtnIndRed.TabStop = False
@@ -1179,7 +1179,7 @@ Partial Class MngrCCP
         Me.PictureBox14_PtnInd_Grn.Image = CType(resources.GetObject("PictureBox14_PtnInd_Grn.Image"), System.Drawing.Image)
         Me.PictureBox14_PtnInd_Grn.Location = New System.Drawing.Point(36, 86)
         Me.PictureBox14_PtnInd_Grn.Name = "PictureBox14_PtnInd_Grn"
-        Me.PictureBox14_PtnInd_Grn.Size = New System.Drawing.Size(17, XbiasRight)
+        Me.PictureBox14_PtnInd_Grn.Size = New System.Drawing.Size(17, 18)
         Me.PictureBox14_PtnInd_Grn.SizeMode = System.Windows.Forms.PictureBoxSizeMode.StretchImage
         Me.PictureBox14_PtnInd_Grn.TabIndex = 31
         Me.PictureBox14_PtnInd_Grn.TabStop = False
@@ -1243,7 +1243,7 @@ Partial Class MngrCCP
         Me.Label19.Location = New System.Drawing.Point(5, 223)
         Me.Label19.Name = "Label19"
         Me.Label19.Size = New System.Drawing.Size(89, 16)
-        Me.Label19.TabIndex = YbiasTop
+        Me.Label19.TabIndex = 26
         Me.Label19.Text = "Optimization"
         '
         'ListBox3_Opt
@@ -1308,7 +1308,7 @@ Partial Class MngrCCP
         Me.Label11.Location = New System.Drawing.Point(9, 27)
         Me.Label11.Name = "Label11"
         Me.Label11.Size = New System.Drawing.Size(102, 16)
-        Me.Label11.TabIndex = XbiasRight
+        Me.Label11.TabIndex = 18
         Me.Label11.Text = "List of Analysis"
         '
         'Label49
@@ -1317,8 +1317,8 @@ Partial Class MngrCCP
         Me.Label49.Font = New System.Drawing.Font("Arial", 12.0!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label49.Location = New System.Drawing.Point(8, 297)
         Me.Label49.Name = "Label49"
-        Me.Label49.Size = New System.Drawing.Size(0, XbiasRight)
-        Me.Label49.TabIndex = XbiasRight
+        Me.Label49.Size = New System.Drawing.Size(0, 18)
+        Me.Label49.TabIndex = 18
         '
         'ListBox1_Ptn
         '
