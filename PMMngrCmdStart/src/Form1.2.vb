@@ -56,34 +56,35 @@ Public Class Form1
     Private Function StopService(ByVal serviceName As String) As Boolean
         Dim ic As Integer = 0
 
-        Dim sc As New ServiceProcess.ServiceController(serviceName)
+        Using sc As New ServiceProcess.ServiceController(serviceName)
 
-        Try
-            ' Any exception from Stop is shown as a rights problem, whatever its cause.
-            sc.Stop()
-        Catch ex As Exception
-            MsgBox("Please run as administrator!", MsgBoxStyle.Information)
-            Return False
-        End Try
-        ' Polls once a second for at most 30 tries, about 30 seconds, on the UI thread, so the
-        ' form does not repaint meanwhile.
-        Do While ic < 30
-            ' Refresh is needed so Status is queried again instead of returning the cached value.
-            sc.Refresh()
-            Threading.Thread.Sleep(1000)
+            Try
+                ' Any exception from Stop is shown with its own message.
+                sc.Stop()
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.Information)
+                Return False
+            End Try
+            ' Polls once a second for at most 30 tries, about 30 seconds, on the UI thread, so the
+            ' form does not repaint meanwhile.
+            Do While ic < 30
+                ' Refresh is needed so Status is queried again instead of returning the cached value.
+                sc.Refresh()
+                Threading.Thread.Sleep(1000)
 
-            If sc.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
-                Exit Do
-            Else
-                ' On the last try without reaching Stopped the call reports failure, so True is
-                ' returned only through Exit Do.
-                If ic = 29 Then
-                    Return False
+                If sc.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
+                    Exit Do
+                Else
+                    ' On the last try without reaching Stopped the call reports failure, so True is
+                    ' returned only through Exit Do.
+                    If ic = 29 Then
+                        Return False
+                    End If
                 End If
-            End If
-            ic = ic + 1
+                ic = ic + 1
 
-        Loop
+            Loop
+        End Using
 
         Return True
 
@@ -95,29 +96,30 @@ Public Class Form1
     Private Function StartService(ByVal serviceName As String) As Boolean
         Dim ic As Integer = 0
 
-        Dim sc As New ServiceProcess.ServiceController(serviceName)
-        Try
-            sc.Start()
-        Catch ex As Exception
-            MsgBox("Please run as administrator!", MsgBoxStyle.Information)
-            Return False
-        End Try
+        Using sc As New ServiceProcess.ServiceController(serviceName)
+            Try
+                sc.Start()
+            Catch ex As Exception
+                MsgBox("Please run as administrator!", MsgBoxStyle.Information)
+                Return False
+            End Try
 
-        Do While ic < 30
-            sc.Refresh()
-            Threading.Thread.Sleep(1000)
+            Do While ic < 30
+                sc.Refresh()
+                Threading.Thread.Sleep(1000)
 
-            If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
-                Exit Do
-            Else
-                ' On the last try without reaching Running the call reports failure.
-                If ic = 29 Then
-                    Return False
+                If sc.Status = ServiceProcess.ServiceControllerStatus.Running Then
+                    Exit Do
+                Else
+                    ' On the last try without reaching Running the call reports failure.
+                    If ic = 29 Then
+                        Return False
+                    End If
                 End If
-            End If
-            ic = ic + 1
+                ic = ic + 1
 
-        Loop
+            Loop
+        End Using
 
         Return True
 
@@ -176,7 +178,9 @@ Public Class Form1
         For i As Integer = 0 To NumMyService - 1
             If ServiceIsExisted(MyServices(i).Name) Then
                 MyServices(i).bIsExisted = True
-                MyServices(i).Status = New ServiceProcess.ServiceController(MyServices(i).Name).Status
+                Using sc As New ServiceProcess.ServiceController(MyServices(i).Name)
+                    MyServices(i).Status = sc.Status
+                End Using
             Else
                 MyServices(i).bIsExisted = False
                 ' Zero is not a member of ServiceControllerStatus, whose values start at Stopped =
@@ -197,6 +201,7 @@ Public Class Form1
     ''' </summary>
     Private Sub SetLableFeature()
 
+        Button1_PreProc.Enabled = True
         Select Case MyServices(0).Status
 
             Case ServiceProcess.ServiceControllerStatus.Running
@@ -222,6 +227,7 @@ Public Class Form1
                 Button1_PreProc.Show()
         End Select
 
+        Button2_Engine.Enabled = True
         Select Case MyServices(1).Status
 
             Case ServiceProcess.ServiceControllerStatus.Running
@@ -246,6 +252,7 @@ Public Class Form1
                 Button2_Engine.Show()
         End Select
 
+        Button3_Expert.Enabled = True
         Select Case MyServices(2).Status
 
             Case ServiceProcess.ServiceControllerStatus.Running
@@ -270,6 +277,7 @@ Public Class Form1
                 Button3_Expert.Show()
         End Select
 
+        Button4_Rate.Enabled = True
         Select Case MyServices(3).Status
 
             Case ServiceProcess.ServiceControllerStatus.Running
@@ -294,6 +302,7 @@ Public Class Form1
                 Button4_Rate.Show()
         End Select
 
+        Button5_Simu.Enabled = True
         Select Case MyServices(4).Status
 
             Case ServiceProcess.ServiceControllerStatus.Running
