@@ -75,33 +75,33 @@ Public Class Form1
 
         Dim SecondCount As Integer = 0
 
-        Dim objService As System.ServiceProcess.ServiceController = New System.ServiceProcess.ServiceController(serviceName)
-        Try
-            ' Any failure of Stop, whatever its cause, shows the administrator message and returns
-            ' False.
-            objService.Stop()
-        Catch ex As Exception
-            MsgBox("Please run as administrator!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
-            Return False
-        End Try
-
-
-        ' Polls once a second for at most 30 checks. The first check comes about 1 s after the
-        ' request, and the last, at SecondCount 29, comes about 30 s after it before False is
-        ' returned.
-        While SecondCount < 30
-            objService.Refresh()
-            System.Threading.Thread.Sleep(1000)
-
-            If objService.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
-                GoTo SUCCESS
-            ElseIf SecondCount = 29 Then
+        Using objService As New System.ServiceProcess.ServiceController(serviceName)
+            Try
+                ' Any failure of Stop shows its own message and returns False.
+                objService.Stop()
+            Catch ex As Exception
+                MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
                 Return False
-            End If
+            End Try
 
-            SecondCount += 1
-            ' Loop back
-        End While
+
+            ' Polls once a second for at most 30 checks. The first check comes about 1 s after the
+            ' request, and the last, at SecondCount 29, comes about 30 s after it before False is
+            ' returned.
+            While SecondCount < 30
+                objService.Refresh()
+                System.Threading.Thread.Sleep(1000)
+
+                If objService.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
+                    GoTo SUCCESS
+                ElseIf SecondCount = 29 Then
+                    Return False
+                End If
+
+                SecondCount += 1
+                ' Loop back
+            End While
+        End Using
 SUCCESS:
         Return True
 
@@ -112,30 +112,35 @@ SUCCESS:
     ''' </summary>
     Private Function StartService(ByVal serviceName As String) As Boolean
         Dim SecondCount As Integer = 0
-        Dim objService As System.ServiceProcess.ServiceController = New System.ServiceProcess.ServiceController(serviceName)
-        Try
-            ' Any failure of Start, whatever its cause, shows the administrator message and
-            ' returns False.
-            objService.Start()
-        Catch ex As Exception
-            MsgBox("Please run as administrator!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
-            Return False
-        End Try
-
-        ' Same 30-check, roughly 30 s limit as StopService, waiting for Running instead of
-        ' Stopped.
-        While SecondCount < 30
-            objService.Refresh()
-            System.Threading.Thread.Sleep(1000)
-            If objService.Status = ServiceProcess.ServiceControllerStatus.Running Then
-                GoTo SUCCESS
-            ElseIf SecondCount = 29 Then
+        Using objService As New System.ServiceProcess.ServiceController(serviceName)
+            Try
+                ' Any failure of Start or Continue, whatever its cause, shows the administrator
+                ' message and returns False. A paused service is resumed rather than started.
+                If objService.Status = ServiceProcess.ServiceControllerStatus.Paused Then
+                    objService.Continue()
+                Else
+                    objService.Start()
+                End If
+            Catch ex As Exception
+                MsgBox("Please run as administrator!", MsgBoxStyle.OkOnly Or MsgBoxStyle.Information)
                 Return False
-            End If
+            End Try
 
-            SecondCount += 1
-            ' Loop back
-        End While
+            ' Same 30-check, roughly 30 s limit as StopService, waiting for Running instead of
+            ' Stopped.
+            While SecondCount < 30
+                objService.Refresh()
+                System.Threading.Thread.Sleep(1000)
+                If objService.Status = ServiceProcess.ServiceControllerStatus.Running Then
+                    GoTo SUCCESS
+                ElseIf SecondCount = 29 Then
+                    Return False
+                End If
+
+                SecondCount += 1
+                ' Loop back
+            End While
+        End Using
 SUCCESS:
 
         Return True
@@ -186,6 +191,11 @@ SUCCESS:
 
         ' Fresh snapshot of installed services; ServiceIsExisted searches only this array, so it
         ' must be filled before the loop.
+        If Me.SystemServices IsNot Nothing Then
+            For Each svc As ServiceController In Me.SystemServices
+                svc.Dispose()
+            Next
+        End If
         Me.SystemServices = Nothing
         Me.SystemServices = ServiceController.GetServices
 
@@ -194,7 +204,9 @@ SUCCESS:
             MyServices(i).bIsExisted = Me.ServiceIsExisted(MyServices(i).Name)
 
             If MyServices(i).bIsExisted Then
-                MyServices(i).Status = New ServiceController(MyServices(i).Name).Status
+                Using svcCtrl As New ServiceController(MyServices(i).Name)
+                    MyServices(i).Status = svcCtrl.Status
+                End Using
             Else
                 ' ServiceControllerStatus has no member with value zero, so 0 serves here as the
                 ' "not installed" marker that SetLableFeature tests for.
@@ -216,6 +228,7 @@ SUCCESS:
         '################################################################
         '     PRE_PROCESS The Pre Process status
         controStatus = MyServices(serviceNum).Status
+        Me.Button1_PreProc.Enabled = True
         'Services is running
         If controStatus = ServiceProcess.ServiceControllerStatus.Running Then
             Me.Label1_PreProcSts.Text = "Running"
@@ -235,8 +248,8 @@ SUCCESS:
             Me.Label1_PreProcSts.Text = "Not Exist"
             Me.Label1_PreProcSts.ForeColor = Color.DarkGray
             Me.Button1_PreProc.Text = "NA"
-            ' The other branches only call Show and never set Enabled back to True, so a button
-            ' disabled here stays disabled for the life of the form.
+            ' Enabled is set back to True before each status check, so a button disabled here
+            ' is re-enabled once the service is installed.
             Me.Button1_PreProc.Enabled = False
 
         'Service is paused (it mean when user push ctrl+c on service console)
@@ -258,6 +271,7 @@ SUCCESS:
         '################################################################
         '     Engine status
         controStatus = MyServices(1).Status
+        Me.Button2_Engine.Enabled = True
         'Services is running
         If controStatus = ServiceProcess.ServiceControllerStatus.Running Then
             Me.Label2_EngineSts.Text = "Running"
@@ -296,6 +310,7 @@ SUCCESS:
         '################################################################
         '     Expert status
         controStatus = MyServices(2).Status
+        Me.Button3_Expert.Enabled = True
         'Services is running
         If controStatus = ServiceProcess.ServiceControllerStatus.Running Then
             Me.Label3_ExpertSts.Text = "Running"
@@ -336,6 +351,7 @@ SUCCESS:
         '################################################################
         '      Rate status
         controStatus = MyServices(3).Status
+        Me.Button4_Rate.Enabled = True
         'Services is running
         If controStatus = ServiceProcess.ServiceControllerStatus.Running Then
             Me.Label4_RateSts.Text = "Running"
@@ -375,6 +391,7 @@ SUCCESS:
         '################################################################
         '      Simulation status
         controStatus = MyServices(4).Status
+        Me.Button5_Simu.Enabled = True
         'Services is running
         If controStatus = ServiceProcess.ServiceControllerStatus.Running Then
             Me.Label5_SimuSts.Text = "Running"
@@ -643,7 +660,8 @@ SUCCESS:
 
 
         Catch ex As Exception
-
+            Me.Label6_Note.Text = "Starting all services process failed."
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
         End Try
 
     End Sub
@@ -674,7 +692,8 @@ SUCCESS:
             SetServiceStartType(MyServices(0).Name, "delayed-auto")
 
         Catch ex As Exception
-
+            Me.Label6_Note.Text = "Stopping all services process failed."
+            MsgBox(ex.Message, MsgBoxStyle.OkOnly Or MsgBoxStyle.Critical)
         End Try
 
     End Sub

@@ -15,6 +15,8 @@ Namespace System.ServiceProcess
     End Enum
 
     Public Class ServiceController
+        Implements IDisposable
+
         Public Shared Folder As String = AppDomain.CurrentDomain.BaseDirectory
         Public Shared LockFolder As String = IO.Path.GetTempPath()
         Private Shared ReadOnly Names() As String = {"PMPtnData", "PMPtnEngine", "PMPtnExpert", "PMPtnRate", "PMPtnSimu"}
@@ -63,7 +65,16 @@ Namespace System.ServiceProcess
             Run("kill", Pid().ToString())
         End Sub
 
+        ' mono-service resumes a paused service on SIGUSR2.
+        Public Sub [Continue]()
+            Run("kill", "-USR2 " & Pid().ToString())
+        End Sub
+
         Public Sub Refresh()
+        End Sub
+
+        ' Nothing is held open between calls.
+        Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
 
         Private Shared Sub Run(ByVal file As String, ByVal args As String)

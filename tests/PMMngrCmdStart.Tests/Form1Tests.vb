@@ -86,6 +86,10 @@ Public Class Form1Tests
         Assert.Equal("Not Exist", Ctl(f, "Label2_EngineSts").Text)
         Assert.False(Ctl(f, "Button2_Engine").Enabled)
         Assert.False(Ctl(f, "Button5_StartPrj").Enabled)
+        ' Installed later, it is offered again at the next refresh.
+        InstallEngine()
+        f.RefreshForm()
+        Assert.True(Ctl(f, "Button2_Engine").Enabled)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
