@@ -19,11 +19,13 @@ Public Class PMDataCollect
     End Sub
 
     Friend WithEvents Timer1 As System.Timers.Timer
+    Private ServiceStopping As Boolean = False
 
     Private Sub Timer1_Elapsed(ByVal sender As Object, ByVal e As System.Timers.ElapsedEventArgs) Handles Timer1.Elapsed
         Dim flg As Long
 
         Timer1.Stop()
+        If ServiceStopping Then Exit Sub
 
         On Error GoTo L1
         flg = EncryptLic.VerifyLics()
@@ -175,11 +177,13 @@ L1:
     End Sub
 
     Protected Overrides Sub OnStart(ByVal args() As String)
+        ServiceStopping = False
         PMDll.WriteMsgFile(MsgFileName, "service start")
         Timer1.Start()
     End Sub
 
     Protected Overrides Sub OnStop()
+        ServiceStopping = True
         PMDll.WriteMsgFile(MsgFileName, "service stop")
         Timer1.Stop()
     End Sub

@@ -52,6 +52,7 @@ Public Class PMPtnEngine
 
     End Sub
     Friend WithEvents Timer1 As System.Timers.Timer
+    Private ServiceStopping As Boolean = False
     Friend WithEvents EventLog1 As System.Diagnostics.EventLog
 
     ' Overrides dispose to clean up the component list.
@@ -77,6 +78,7 @@ Public Class PMPtnEngine
         ' The tick stops the timer so a slow run cannot overlap the next Elapsed event; every exit
         ' path below restarts it.
         Timer1.Stop()
+        If ServiceStopping Then Exit Sub
 
         st = Now
 
@@ -209,12 +211,14 @@ L1:
     Protected Overrides Sub OnStart(ByVal args() As String)
         ' Add code here to start your service. Your service will start
         ' running in this method.
+        ServiceStopping = False
         EventLog1.WriteEntry("In onstart sub of PMPtnEngine Service")
 
     End Sub
 
     Protected Overrides Sub OnStop()
         ' Add code here to perform any tear-down necessary to stop your service.
+        ServiceStopping = True
         EventLog1.WriteEntry("In onStop sub of PMPtnEngine Service")
         Timer1.Stop()
     End Sub

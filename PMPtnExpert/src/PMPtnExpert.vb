@@ -54,10 +54,12 @@ Public Class PMPtnExpert
 
     End Sub
     Friend WithEvents Timer1 As System.Timers.Timer
+    Private ServiceStopping As Boolean = False
     Friend WithEvents EventLog1 As System.Diagnostics.EventLog
     Private Sub Timer1_Elapsed(sender As Object, e As System.Timers.ElapsedEventArgs) Handles Timer1.Elapsed
         ' Stopped so a long pass cannot overlap the next tick; every exit path below restarts it.
         Timer1.Stop()
+        If ServiceStopping Then Exit Sub
         ' go timer1 main sub
 
         On Error GoTo ErrorHandler
@@ -291,11 +293,13 @@ Jumpout:
         ' Add code here to start your service. OnStart must set
         ' running = True for your service to run.
         ' Put a log entry here
+        ServiceStopping = False
         msgStr += "service start" & vbCrLf
         EventLog1.WriteEntry("In onstart sub of PMPtnExpert Service")
     End Sub
 
     Protected Overrides Sub OnStop()
+        ServiceStopping = True
         msgStr += "service stop" & vbCrLf
         EventLog1.WriteEntry("In onStop sub of PMPtnExpert Service")
         Timer1.Stop()

@@ -64,8 +64,10 @@ Public Class PMPtnRate
 
     Friend WithEvents EventLog1 As System.Diagnostics.EventLog
     Friend WithEvents Timer1 As System.Timers.Timer
+    Private ServiceStopping As Boolean = False
 
     Protected Overrides Sub OnStart(ByVal args() As String)
+        ServiceStopping = False
         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "service start")
         EventLog1.WriteEntry("In onstart sub of PMPtnRate Service")
 
@@ -74,6 +76,7 @@ Public Class PMPtnRate
     End Sub
 
     Protected Overrides Sub OnStop()
+        ServiceStopping = True
         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "service stop")
         EventLog1.WriteEntry("In onStop sub of PMPtnRate Service")
         Timer1.Stop()
@@ -92,6 +95,7 @@ Public Class PMPtnRate
         'The cycle timer is triggered. Once the execution is completed,
         'the timer will be started.
         Timer1.Stop()
+        If ServiceStopping Then Exit Sub
         PMPtnRateFuncs.PMDll.WriteMsgFile(PMPtnRateFuncs.MsgFileName, "Cycle begin: ")
 
         ' From here on, any runtime error jumps to Timer1_Elapsed_Error, which restarts the timer.

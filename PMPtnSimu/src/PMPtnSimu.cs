@@ -11,6 +11,7 @@ namespace PMPtnSimu
 	public class PMPtnSimu : System.ServiceProcess.ServiceBase
 	{
 		private readonly System.Timers.Timer Timer1 = new System.Timers.Timer(TimerInterval);
+		private bool ServiceStopping;
 
 		public static void Main()
 		{
@@ -32,18 +33,22 @@ namespace PMPtnSimu
 
 		protected override void OnStart(string[] args)
 		{
+			ServiceStopping = false;
 			PMDll.WriteMsgFile(MsgFileName, "  ======   Start up  =======  ");
 			Timer1.Start();
 		}
 
 		protected override void OnStop()
 		{
+			ServiceStopping = true;
 			Timer1.Stop();
 		}
 
 		private void Timer1_Elapsed(object sender, System.Timers.ElapsedEventArgs e)
 		{
 			Timer1.Stop();
+			if (ServiceStopping)
+				return;
 			try
 			{
 				long flg = EncryptLic.VerifyLics();
