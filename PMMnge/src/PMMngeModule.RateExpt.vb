@@ -126,24 +126,26 @@ Partial Module PMMngeModule
                         Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).EnableSSAlmEmail = "N"
                         Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).EnableSSPreAltEmail = "N"
                     End If
-                    ' This runs in both branches, so newPara4 to newPara19 always end as "Spare
-                    ' Parameter" and the values read above do not survive.
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara4 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara5 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara6 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara7 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara8 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara9 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara10 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara11 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara12 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara13 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara14 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara15 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara16 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara17 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara18 = "Spare Parameter"
-                    Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara19 = "Spare Parameter"
+                    ' Only a seven-field line, which carries no spare fields, gets "Spare
+                    ' Parameter" for newPara4 to newPara19.
+                    If UBound(strTmp) <= 6 Then
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara4 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara5 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara6 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara7 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara8 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara9 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara10 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara11 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara12 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara13 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara14 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara15 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara16 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara17 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara18 = "Spare Parameter"
+                        Units(intUnitNo).MdlPara(Units(intUnitNo).AssessedMdlNo(intMdlCount)).newPara19 = "Spare Parameter"
+                    End If
                 Next intMdlCount
 
                 ' Layout is key=count=names, where the names are comma separated and at least

@@ -196,22 +196,24 @@ Partial Module PMPtnRateFuncs
                 End If
 
                 PMDll.WriteMsgFile(MsgFileName, "Troubleshooting 3 ... continue")
-                Units(UnitNo).Mdls(MdlNo).newPara4 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara5 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara6 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara7 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara8 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara9 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara10 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara11 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara12 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara13 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara14 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara15 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara16 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara17 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara18 = "Spare Parameter"
-                Units(UnitNo).Mdls(MdlNo).newPara19 = "Spare Parameter"
+                If UBound(vData) <= 6 Then
+                    Units(UnitNo).Mdls(MdlNo).newPara4 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara5 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara6 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara7 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara8 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara9 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara10 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara11 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara12 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara13 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara14 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara15 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara16 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara17 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara18 = "Spare Parameter"
+                    Units(UnitNo).Mdls(MdlNo).newPara19 = "Spare Parameter"
+                End If
 
                 Units(UnitNo).Mdls(MdlNo).ScoreSafeTag = Units(UnitNo).NameUnit & "\" & _
                                                             Units(UnitNo).Mdls(MdlNo).MdlName & _
