@@ -142,6 +142,7 @@ Partial Module PMPtnRateFuncs
         mysmtp.Send(mymsg)
         PMDll.WriteMsgFile(MsgFileName, "Email sent out! ")
         mysmtp.Dispose()
+        mymsg.Dispose()
 
         SendMail = True
         Exit Function
@@ -149,6 +150,7 @@ Partial Module PMPtnRateFuncs
 Errhand:
         PMDll.WriteMsgFile(MsgFileName, "Error: Send mail function for unit! " + Units(Num).NameUnit)
         mysmtp.Dispose()
+        mymsg.Dispose()
         Return SendMail
     End Function
 

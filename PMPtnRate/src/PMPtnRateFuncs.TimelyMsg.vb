@@ -305,6 +305,7 @@ Partial Module PMPtnRateFuncs
 
             PMDll.WriteMsgFile(MsgFileName, "Email sent out! ")
             smtp.Dispose()
+            email.Dispose()
 
             SendTimelyMsg = True
 
