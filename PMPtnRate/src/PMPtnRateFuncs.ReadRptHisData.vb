@@ -33,29 +33,31 @@ Partial Module PMPtnRateFuncs
         End If
         PMDll.WriteMsgFile(MsgFileName, "ReadRptHisData 2: report type: " & Units(Num).Rpts.Type)
 
-        ' The record arrays are sized from the sample count. The contributor arrays have columns 0
-        ' to 5, of which only 0 to 4 are filled.
-        ReDim Units(Num).Rpts.AltType(SampleNum + 1)
-        ReDim Units(Num).Rpts.AltCategory(SampleNum + 1)
-        ReDim Units(Num).Rpts.AltStartT(SampleNum + 1)
-        ReDim Units(Num).Rpts.AltEndT(SampleNum + 1)
-        ReDim Units(Num).Rpts.AltPosition(SampleNum + 1)
-        ReDim Units(Num).Rpts.AltMdl(SampleNum + 1)
-        ReDim Units(Num).Rpts.MinSafe(SampleNum + 1)
-        ReDim Units(Num).Rpts.MinSS(SampleNum + 1)
+        ' The record arrays are sized from the sample count times the model count, as records of
+        ' all models share one list. The contributor arrays have columns 0 to 5, of which only 0
+        ' to 4 are filled.
+        Dim AltNum As Long = (SampleNum + 1) * Math.Max(Units(Num).NumMdls, 1)
+        ReDim Units(Num).Rpts.AltType(AltNum)
+        ReDim Units(Num).Rpts.AltCategory(AltNum)
+        ReDim Units(Num).Rpts.AltStartT(AltNum)
+        ReDim Units(Num).Rpts.AltEndT(AltNum)
+        ReDim Units(Num).Rpts.AltPosition(AltNum)
+        ReDim Units(Num).Rpts.AltMdl(AltNum)
+        ReDim Units(Num).Rpts.MinSafe(AltNum)
+        ReDim Units(Num).Rpts.MinSS(AltNum)
 
-        ReDim Units(Num).Rpts.Analytics(SampleNum + 1)
+        ReDim Units(Num).Rpts.Analytics(AltNum)
 
-        ReDim Units(Num).Rpts.ContribtTag(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.ContribtDesc(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.Contribt(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.InputMax(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.InputMin(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.InputStdPerct(SampleNum + 1, 5)
-        ReDim Units(Num).Rpts.MdlNo(SampleNum + 1)
+        ReDim Units(Num).Rpts.ContribtTag(AltNum, 5)
+        ReDim Units(Num).Rpts.ContribtDesc(AltNum, 5)
+        ReDim Units(Num).Rpts.Contribt(AltNum, 5)
+        ReDim Units(Num).Rpts.InputMax(AltNum, 5)
+        ReDim Units(Num).Rpts.InputMin(AltNum, 5)
+        ReDim Units(Num).Rpts.InputStdPerct(AltNum, 5)
+        ReDim Units(Num).Rpts.MdlNo(AltNum)
 
         'F7
-        ReDim Units(Num).Rpts.ContribtFullTag(SampleNum + 1, 5)
+        ReDim Units(Num).Rpts.ContribtFullTag(AltNum, 5)
         Dim HisValue(SampleNum + 1) As Integer
         Dim TempD As Double
         Dim TempObj As Object
