@@ -48,12 +48,12 @@ ErrHand:
         ErrVal = -99999
 
         If Flag = "Max" Then
-            RtnVal = -9999
+            RtnVal = If(Num > 0, PV(0), -9999)
             For rcnt = 0 To Num - 1
                 RtnVal = If(RtnVal < PV(rcnt), PV(rcnt), RtnVal)
             Next
         ElseIf Flag = "Min" Then
-            RtnVal = 99999
+            RtnVal = If(Num > 0, PV(0), 99999)
             For rcnt = 0 To Num - 1
                 RtnVal = If(RtnVal > PV(rcnt), PV(rcnt), RtnVal)
             Next
