@@ -23,6 +23,7 @@ Partial Module PMPtnRateFuncs
 
         Dim SumFloat As Double
         Dim Icolumn As Integer
+        Dim HtmStarted As Boolean = False
 
         Dim m As Integer
 
@@ -45,6 +46,7 @@ Partial Module PMPtnRateFuncs
         ' report file.
         If EFC21_ReadRptHisData(Num) = True Then
             PMDll.WriteMsgFile(MsgFileName, "Read historian for report done: " + Units(Num).Rpts.FileName)
+            HtmStarted = True
         Else
             PMDll.WriteMsgFile(MsgFileName, "Read historian for report failed: " + Units(Num).Rpts.FileName)
             Return False
@@ -594,10 +596,18 @@ Partial Module PMPtnRateFuncs
         Return True
 
 ' Every runtime error after On Error, including a bad index or a failed file write, lands here.
-' The function logs the error and returns False.
+' The function logs the error, removes any partly written report file and returns False.
 Gen_Htm_Err:
         PMDll.WriteMsgFile(MsgFileName, "Error: Generate HTM file function failed! " + Units(Num).Rpts.FileName)
+        If HtmStarted Then DeletePartialHtmFile(Units(Num).Rpts.FileName)
         Return False
     End Function
+
+    Private Sub DeletePartialHtmFile(ByVal FileName As String)
+        Try
+            If System.IO.File.Exists(FileName) Then System.IO.File.Delete(FileName)
+        Catch
+        End Try
+    End Sub
 
 End Module
