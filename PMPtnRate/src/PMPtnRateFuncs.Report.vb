@@ -99,6 +99,7 @@ ErrHandler:
                 Units(Num).Rpts.NewRptSts(5) = False
             End If
         Else
+            Units(Num).Rpts.NewRptSts(5) = False
         End If
 
         'Quarterly Report
@@ -123,6 +124,7 @@ ErrHandler:
                 Units(Num).Rpts.NewRptSts(4) = False
             End If
         Else
+            Units(Num).Rpts.NewRptSts(4) = False
         End If
 
         'Monthly Report
@@ -147,6 +149,7 @@ ErrHandler:
                 Units(Num).Rpts.NewRptSts(3) = False
             End If
         Else
+            Units(Num).Rpts.NewRptSts(3) = False
         End If
 
         'Weekly Report
@@ -172,6 +175,7 @@ ErrHandler:
                 Units(Num).Rpts.NewRptSts(2) = False
             End If
         Else
+            Units(Num).Rpts.NewRptSts(2) = False
         End If
 
         'Daily Report
@@ -197,6 +201,7 @@ ErrHandler:
                 Units(Num).Rpts.NewRptSts(1) = False
             End If
         Else
+            Units(Num).Rpts.NewRptSts(1) = False
         End If
 
         'Shift Report  ******************
@@ -239,6 +244,7 @@ ErrHandler:
                 Exit For
             End If
         Next
+        If i = Units(Num).NumShiftsPerDay Then Units(Num).Rpts.NewRptSts(0) = False
 
 ' Shared tail for both paths. Regular is True only when one of the periodic blocks above set it,
 ' so a client request is served only on calls that produced no scheduled report.

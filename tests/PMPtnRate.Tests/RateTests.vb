@@ -98,6 +98,16 @@ Public Class RateTests
         Assert.Contains("综合评估分：90<", htm)
         Assert.Single(sink.Mails)
         Assert.Contains("RCPT TO:<ops@plant.example>", sink.Mails(0))
+        ' A later hour re-arms the schedule, so the next midnight builds the daily report again.
+        LocalHour(12)
+        CreateRpt(0)
+        File.Delete(rpt)
+        LocalHour(0)
+        For i = 1 To 5
+            Assert.True(CreateRpt(0))
+            If File.Exists(rpt) Then Exit For
+        Next
+        Assert.True(File.Exists(rpt))
     End Sub
 
     <Fact>
