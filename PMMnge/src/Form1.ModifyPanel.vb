@@ -168,11 +168,16 @@ Partial Public Class Form1
                         If UBound(varStr) <> 1 Then
                             ShowMsg(vbCrLf & "Improper format of line " & CStr(rowNo + 1))
                         Else
-                            Units(SelectedUnit).NumGrp = CInt(varStr(0))
+                            b = CInt(varStr(0))
                             varSplit = Split(varStr(1), ",")
-                            If UBound(varSplit) <> (Units(SelectedUnit).NumGrp - 1) Then
+                            varTemp = 0
+                            For a = 0 To UBound(Units(SelectedUnit).ShiftTable)
+                                If Units(SelectedUnit).ShiftTable(a) > varTemp Then varTemp = Units(SelectedUnit).ShiftTable(a)
+                            Next
+                            If (UBound(varSplit) <> (b - 1)) Or (varTemp > b) Then
                                 ShowMsg(vbCrLf & "Improper format of line " & CStr(rowNo + 1))
                             Else
+                                Units(SelectedUnit).NumGrp = b
                                 ReDim Units(SelectedUnit).GrpName(Units(SelectedUnit).NumGrp - 1)
                                 For a = 0 To Units(SelectedUnit).NumGrp - 1
                                     Units(SelectedUnit).GrpName(a) = varSplit(a)
@@ -193,11 +198,12 @@ Partial Public Class Form1
                         If UBound(varStr) <> 1 Then
                             ShowMsg(vbCrLf & "Improper format of line " & CStr(rowNo + 1))
                         Else
-                            Units(SelectedUnit).NumShiftPerDay = CInt(varStr(0))
+                            b = CInt(varStr(0))
                             varSplit = Split(varStr(1), ",")
-                            If UBound(varSplit) <> (Units(SelectedUnit).NumShiftPerDay - 1) Then
+                            If UBound(varSplit) <> (b - 1) Then
                                 ShowMsg(vbCrLf & "Improper format of line " & CStr(rowNo + 1))
                             Else
+                                Units(SelectedUnit).NumShiftPerDay = b
                                 ReDim Units(SelectedUnit).ShiftLength(Units(SelectedUnit).NumShiftPerDay - 1)
                                 For a = 0 To Units(SelectedUnit).NumShiftPerDay - 1
                                     Units(SelectedUnit).ShiftLength(a) = CDbl(varSplit(a))
