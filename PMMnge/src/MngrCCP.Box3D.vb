@@ -257,6 +257,8 @@ Partial Public Class MngrCCP
             Catch ex As Exception
 
             End Try
+            pen1.Dispose()
+            g.Dispose()
         Catch ex As Exception
 
         End Try
@@ -272,6 +274,8 @@ Partial Public Class MngrCCP
         Dim brush1 = New SolidBrush(Color.FromArgb(a, a, colorBlue))
 
         g.FillEllipse(brush1, x - radius, y - radius, 2 * radius, 2 * radius)
+        brush1.Dispose()
+        g.Dispose()
 
     End Sub
 

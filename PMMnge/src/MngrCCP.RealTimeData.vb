@@ -210,6 +210,9 @@ Partial Public Class MngrCCP
 
         Catch ex As Exception
 
+        Finally
+            p1.Dispose()
+            A.Dispose()
         End Try
     End Sub
     Private Sub FreshBox()
@@ -336,6 +339,9 @@ Partial Public Class MngrCCP
 
         Catch ex As Exception
 
+        Finally
+            p1.Dispose()
+            A.Dispose()
         End Try
     End Sub
 
