@@ -64,7 +64,7 @@ Partial Module PMMngeModule
                     If UBound(ModelPara) > 1 Then
                         Units(ActUnit(b)).MdlPara(c).processType = ModelPara(1)
                         Units(ActUnit(b)).MdlPara(c).EnableOPT = ModelPara(2)
-                        Units(ActUnit(b)).MdlPara(c).existOptCtrller = ModelPara(3)
+                        Units(ActUnit(b)).MdlPara(c).existOptCtrller = If(UBound(ModelPara) > 2, ModelPara(3), "N")
                     Else
                         Units(ActUnit(b)).MdlPara(c).processType = "C"
                         Units(ActUnit(b)).MdlPara(c).EnableOPT = "N"
