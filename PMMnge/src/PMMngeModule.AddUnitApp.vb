@@ -31,12 +31,13 @@ Partial Module PMMngeModule
             ' ActUnit is not resized here, so it must already hold at least NumUnit entries.
             ReDim Preserve Units(ActNum - 1)
             Dim newName As String = "NewUnit" & CStr(ActNum)
-            ' This is a single pass, and each clash appends ActNum once. With ActNum = 3,
-            ' "NewUnit3" becomes "NewUnit33". Only units checked after the clash are compared
+            ' Each clash appends ActNum and restarts the check. With ActNum = 3,
+            ' "NewUnit3" becomes "NewUnit33". Every unit is then compared again
             ' against the extended name.
             For i As Integer = 0 To ActNum - 2
                 If newName = Units(i).UnitName Then
                     newName = newName & CStr(ActNum)
+                    i = -1
                 End If
             Next
             Units(ActNum - 1).UnitName = newName                'Unit Name
@@ -152,7 +153,7 @@ Partial Module PMMngeModule
             .InitLength = 0                     'Initiation Length
             .TriggerNo = 1                      'Optimization Trigger TAG Number (in output tags)
             .TriggerVal = -1                    'Trigger Value is a value that is normally determined by operators (CR)
-            .EnableOPT = "Y"                    'Enable the optimizer
+            .EnableOPT = "N"                    'Enable the optimizer
             .Desc = "App Desc"                  'Neural Model Description
             .PositionNo = 1                     'Number of Positions attached to this model (by defualt, 1=first position)
             ' 60 + 30 + 10 = 100, which equals UnitWeight.
@@ -177,12 +178,13 @@ Partial Module PMMngeModule
 
         End With
 
-        ' This uses the same single-pass suffix rule as unit names. In unit "U1" with NumMdl = 2,
-        ' "U1_NewApp2" becomes "U1_NewApp22" on a clash.
+        ' This uses the same suffix rule as unit names, restarting the check after each clash. In
+        ' unit "U1" with NumMdl = 2, "U1_NewApp2" becomes "U1_NewApp22" on a clash.
         newName = Units(unitNo).UnitName & "_NewApp" & CStr(Units(unitNo).NumMdl)
         For i = 0 To Units(unitNo).NumMdl - 2
             If newName = Units(unitNo).MdlPara(i).NameMdl Then
                 newName = newName & CStr(Units(unitNo).NumMdl)
+                i = -1
             End If
         Next
 
