@@ -117,6 +117,7 @@ Partial Module PMMngeModule
             DataCollectSave = True
         Catch ex As Exception
             ' Any exception returns False. The file may already be truncated or partly written.
+            FileClose(fio)
             DataCollectSave = False
         End Try
     End Function
