@@ -210,15 +210,16 @@ Partial Module PMMngeModule
             Units(UnitPastedTo).MdlPara(Units(UnitPastedTo).NumMdl - 1) = Units(UnitCopied).MdlPara(AppCopied)
             ' The source name must contain an underscore; without one appN(1) throws and the Catch
             ' below shows the error.
-            appN = Split(Units(UnitCopied).MdlPara(AppCopied).NameMdl, "_")
+            appN = Split(Units(UnitCopied).MdlPara(AppCopied).NameMdl, "_", 2)
             ' Example: source "U1_ENTERPRISE" pasted to unit "U2" gives "U2_ENTERPRISE-Copy".
             name = Units(UnitPastedTo).UnitName & "_" & appN(1) & "-Copy"
-            ' A single pass over the existing models, leaving out the new last slot. Each name
-            ' that matches the name built so far adds another "-Copy", so existing "U2_X-Copy"
-            ' turns the name into "U2_X-Copy-Copy".
+            ' Scans the existing models, leaving out the new last slot, and starts over after each
+            ' match. Each name that matches the name built so far adds another "-Copy", so existing
+            ' "U2_X-Copy" turns the name into "U2_X-Copy-Copy".
             For x = 0 To Units(UnitPastedTo).NumMdl - 2
                 If name = Units(UnitPastedTo).MdlPara(x).NameMdl Then
                     name = name & "-Copy"
+                    x = -1
                 End If
             Next
             Units(UnitPastedTo).MdlPara(Units(UnitPastedTo).NumMdl - 1).NameMdl = name
