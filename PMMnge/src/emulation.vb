@@ -14,7 +14,9 @@ Public Class Emulation
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         ' Index 0 is process value, 1 limit midpoint, 2 data file.
-        Call SetEmul(CheckedListBox1.SelectedIndex, CDbl(TextBox1_GallenexPerct.Text))
+        Dim pct As Double
+        If Not Double.TryParse(TextBox1_GallenexPerct.Text, pct) Then Return
+        Call SetEmul(CheckedListBox1.SelectedIndex, pct)
     End Sub
 
     Private Sub Emulation_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
