@@ -96,26 +96,28 @@ Public Class Form1
                 If Microsoft.VisualBasic.Left(Res(i), 8) = "UNITNAME" Then
                     Arg = Split(Res(i), "=")
                     SubItem = Split(Arg(1), ",")
+                    Uinx = -1
                     For j = 0 To NumUnits - 1
 
                         If Units(j).Name = SubItem(0) Then
-                            ' Uinx keeps the last matched unit until the next UNITNAME line. The
+                            ' Uinx holds the unit of the current UNITNAME line, or -1 when that
+                            ' unit is not in the project and its keys are skipped. The
                             ' keys below apply to that unit, so any of them before the first
-                            ' matched UNITNAME indexes Units(-1), throws, and fails the read.
+                            ' UNITNAME indexes Units(-1), throws, and fails the read.
                             Uinx = j + 1
 
                             Exit For
                         End If
                     Next
-                ElseIf Microsoft.VisualBasic.Left(Res(i), 9) = "NUMGROUPS" Then
+                ElseIf Microsoft.VisualBasic.Left(Res(i), 9) = "NUMGROUPS" AndAlso Uinx <> -1 Then
                     Arg = Split(Res(i), "=")
                     ' This takes the text after the second "=". A NUMGROUPS line with only one "="
                     ' throws and fails the read.
                     Units(Uinx - 1).GrpName = Arg(2)
-                ElseIf Microsoft.VisualBasic.Left(Res(i), 15) = "NUMSHIFTSPERDAY" Then
+                ElseIf Microsoft.VisualBasic.Left(Res(i), 15) = "NUMSHIFTSPERDAY" AndAlso Uinx <> -1 Then
                     Arg = Split(Res(i), "=")
                     Units(Uinx - 1).NumShiftPerDay = Arg(1)
-                ElseIf Microsoft.VisualBasic.Left(Res(i), 18) = "MailToReceiverList" Then
+                ElseIf Microsoft.VisualBasic.Left(Res(i), 18) = "MailToReceiverList" AndAlso Uinx <> -1 Then
                     Arg = Split(Res(i), "=")
                     SubItem = Split(Arg(1), ";")
                     ' Only the first address before ";" is kept.
@@ -243,23 +245,26 @@ Public Class Form1
         Try
             ' This re-reads the project so deployment uses the files as they are now. It also
             ' resets the message box.
-            ReadPMprj(FullPrjFileName)
+            If ReadPMprj(FullPrjFileName) = False Then
+                Button1_Start.Enabled = False
+                Exit Sub
+            End If
             TextBox2_Msg.Text += vbCrLf + "Deploying " & ProjectName & " .." & vbTab & Now.ToString & vbCrLf + vbCrLf
             Application.DoEvents()
 
             ' Create model file
-            Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP""", AppWinStyle.Hide)
-            ' Shell returns without waiting, so the percentages below mean the commands were
-            ' started, not finished.
+            Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP""", AppWinStyle.Hide, True)
+            ' The mkdir commands are waited for; the copy commands below are not, so the
+            ' percentages after them mean the copies were started, not finished.
             For i = 0 To NumUnits - 1
                 For j = 0 To Units(i).NumMdl - 1
                     ' Create sub directories 
                     If InStr(Units(i).Mdl(j).Name, """") = 0 Then
                         ' Names containing a double quote are skipped so they cannot end the
                         ' quoted CMD argument early.
-                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\MDL""", AppWinStyle.Hide)
-                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\DataSrc""", AppWinStyle.Hide)
-                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\Output""", AppWinStyle.Hide)
+                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\MDL""", AppWinStyle.Hide, True)
+                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\DataSrc""", AppWinStyle.Hide, True)
+                        Call Shell("CMD.exe /C mkdir """ + DestRootPath + "\APP\" + Units(i).Mdl(j).Name + "\Output""", AppWinStyle.Hide, True)
                     End If
                     Application.DoEvents()
                 Next
