@@ -79,6 +79,7 @@ Public Class Form1
     Public DestSimuCfgFile As String          ' Dest PtnEngine Cfg file name
 
     Public Units() As Unit_Strct
+    Private Deploying As Boolean
 
     Private Sub Timer1_Tick(sender As Object, e As EventArgs) Handles Timer1.Tick
 
@@ -102,24 +103,24 @@ Public Class Form1
                 If Microsoft.VisualBasic.Left(AllLine(i), 8) = "UNITNAME" Then
                     SubLine = Split(AllLine(i), "=")
                     SubSubLine = Split(SubLine(1), ",")
-                    ' If the unit name is not found, Index_UnitName keeps its previous value.
-                    ' Following lines then update the previously selected unit, or throw if no
-                    ' unit has been selected yet.
+                    ' If the unit name is not found, Index_UnitName is -1 and the unit's lines
+                    ' are skipped. Lines before any UNITNAME throw.
+                    Index_UnitName = -1
                     For j = 0 To NumUnits - 1
                         If Units(j).Name = SubSubLine(0) Then
                             Index_UnitName = j + 1
                             Exit For
                         End If
                     Next
-                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 9) = "NUMGROUPS" Then
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 9) = "NUMGROUPS" AndAlso Index_UnitName <> -1 Then
                     SubLine = Split(AllLine(i), "=")
                     ' The group names are the text after the second "=". For example,
                     ' "NUMGROUPS=3=GrpA" gives "GrpA"; "NUMGROUPS=0" gives no name.
                     Units(Index_UnitName - 1).GrpName = If(UBound(SubLine) > 1, SubLine(2), "")
-                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 15) = "NUMSHIFTSPERDAY" Then
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 15) = "NUMSHIFTSPERDAY" AndAlso Index_UnitName <> -1 Then
                     SubLine = Split(AllLine(i), "=")
                     Units(Index_UnitName - 1).NumShiftPerDay = CInt(SubLine(1))
-                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 18) = "MailToReceiverList" Then
+                ElseIf Microsoft.VisualBasic.Left(AllLine(i), 18) = "MailToReceiverList" AndAlso Index_UnitName <> -1 Then
                     SubLine = Split(AllLine(i), "=")
                     ' Only the first entry of the ";" list is kept. For example, "A;B" gives "A".
                     SubSubLine = Split(SubLine(1), ";")
@@ -298,12 +299,19 @@ Public Class Form1
             MyServices(3).Name = "PMPtnRate"
             MyServices(4).Name = "PMPtnSimu"
 
+            If SystemServices IsNot Nothing Then
+                For Each s As ServiceController In SystemServices
+                    s.Dispose()
+                Next
+            End If
             SystemServices = Nothing
             SystemServices = ServiceController.GetServices      ' Read all services on a given machine
             For i = 0 To NumMyService - 1
                 MyServices(i).bIsExisted = ServiceIsExisted(MyServices(i).Name)
                 If MyServices(i).bIsExisted = True Then
-                    MyServices(i).Status = New ServiceController(MyServices(i).Name).Status
+                    Using sc As New ServiceController(MyServices(i).Name)
+                        MyServices(i).Status = sc.Status
+                    End Using
                 Else
                     ' A status of 0 matches no ServiceControllerStatus member, so a missing
                     ' service is never treated as Running, Stopped or Paused. It is therefore
@@ -344,6 +352,9 @@ Public Class Form1
         ' The upper bound is NumMyService - 1 = 4, giving 5 slots that share their indices with
         ' MyServices.
         Dim sysSvc() As ServiceController = New ServiceController(NumMyService - 1) {}
+        If Deploying Then Exit Sub
+        Deploying = True
+        ComboBox1.Enabled = False
         Try
             ShowMsg(vbCrLf & "Start deploying " & ProjectName & " .." & vbTab & Now.ToString)
             ShowMsg("  Completed .. 2%")
@@ -352,13 +363,13 @@ Public Class Form1
             ShowMsg("  Completed .. 6%")
 
             ' j runs from 1 to 2, so only PMPtnEngine and PMPtnExpert are stopped. PMPtnData,
-            ' PMPtnRate and PMPtnSimu are left as they are. The fixed 3 s sleep is the only wait
-            ' for each stop to finish.
+            ' PMPtnRate and PMPtnSimu are left as they are. Each stop is waited for until the
+            ' service reports Stopped, for at most 30 s, after which the deployment fails.
             For j = 1 To NumMyService - 3
                 sysSvc(j) = New ServiceController(MyServices(j).Name)
                 If MyServices(j).Status = ServiceControllerStatus.Running Then
                     sysSvc(j).Stop()
-                    Threading.Thread.Sleep(3000)
+                    sysSvc(j).WaitForStatus(ServiceControllerStatus.Stopped, TimeSpan.FromSeconds(30))
                 End If
             Next
             ShowMsg("  Completed .. 10%")
@@ -467,7 +478,7 @@ Public Class Form1
             ' before the expert. A service in any other state at this moment, such as StopPending,
             ' is not started.
             If MyServices(1).Status = ServiceControllerStatus.Paused Or MyServices(1).Status = ServiceControllerStatus.Stopped Then
-                sysSvc(1).Start()
+                If MyServices(1).Status = ServiceControllerStatus.Paused Then sysSvc(1).Continue() Else sysSvc(1).Start()
                 Threading.Thread.Sleep(8000)
             End If
             i = i + 8
@@ -476,7 +487,7 @@ Public Class Form1
             sysSvc(2) = Nothing
             sysSvc(2) = New ServiceController(MyServices(2).Name)
             If MyServices(2).Status = ServiceControllerStatus.Paused Or MyServices(2).Status = ServiceControllerStatus.Stopped Then
-                sysSvc(2).Start()
+                If MyServices(2).Status = ServiceControllerStatus.Paused Then sysSvc(2).Continue() Else sysSvc(2).Start()
             End If
             i = i + 8
             ShowMsg("  Completed .. " & i & "%")
@@ -491,6 +502,9 @@ Public Class Form1
             ' After a failure, deployment stays disabled until a project is read again
             ' successfully.
             Button1_Start.Enabled = False
+        Finally
+            Deploying = False
+            ComboBox1.Enabled = True
         End Try
     End Sub
 

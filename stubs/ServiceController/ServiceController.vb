@@ -73,6 +73,14 @@ Namespace System.ServiceProcess
         Public Sub Refresh()
         End Sub
 
+        Public Sub WaitForStatus(ByVal desiredStatus As ServiceControllerStatus, ByVal timeout As TimeSpan)
+            Dim deadline As Date = Now + timeout
+            While Status <> desiredStatus
+                If Now > deadline Then Throw New TimeoutException("Service " & ServiceName & " did not reach " & desiredStatus.ToString() & " in time.")
+                Threading.Thread.Sleep(250)
+            End While
+        End Sub
+
         ' Nothing is held open between calls.
         Public Sub Dispose() Implements IDisposable.Dispose
         End Sub
