@@ -79,10 +79,12 @@ Jumpout:
         msgStr = vbCrLf
         Timer1.Start()
         Exit Sub
-' The log is not written here; the error line waits for the next flush.
+' The error line and its details are written to the log here.
 ErrorHandler:
-        msgStr = msgStr + "Error: Timer sub exit abnormally." & vbCrLf
+        msgStr = msgStr + "Error: Timer sub exit abnormally. " & CStr(Err.Number) & " " & Err.Description & vbCrLf
         Timer1.Start()
+        PMPtnExpertFuncs.PMDll.WriteMsgFile(MsgFileName, msgStr)
+        msgStr = vbCrLf
     End Sub
 
     ' The tick's work behind the licence check; an error here goes to the tick's ErrorHandler.
@@ -110,6 +112,10 @@ ErrorHandler:
             If EFC21Dll.DbCommOcxFC7 Is Nothing Then EFC21Dll.DbCommOcxFC7 = DbCom
             If ReadCfg() = False Then
                 msgStr = msgStr & "Error: First time read prj cfg file failed!!" & vbCrLf
+                ' No file has Date.MinValue as its write time, so the next tick reads the file again.
+                FirstRun = True
+                CfgFileDate = Date.MinValue
+                GoTo Jumpout
             Else
                 msgStr = msgStr & "First time read expert prj cfg file success." & vbCrLf
                 If PtnInit() = False Then
