@@ -25,6 +25,7 @@ Public Class Form1
     Public Const PtnExpertCfgFileName = "PMPtnExpert.cfg"
     Public Const PtnRateCfgFileName = "PMPtnRate.cfg"
     Public RootPath As String
+    Private ValidationRunning As Boolean = False
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
 
@@ -328,9 +329,9 @@ Public Class Form1
                             End If
 
                             'MDLNAME=UNIT0040SM1_ENTCLD1_ENCODE1,"depto 34"
-                            mFileContents = My.Computer.FileSystem.ReadAllText(Me.PrjFilePath & ALine2(1) & ".mdl")
-                            ' The .mdl path is the project folder plus the full MDLNAME value. A
-                            ' missing file throws, and the file fails with no message.
+                            mFileContents = My.Computer.FileSystem.ReadAllText(Me.PrjFilePath & Split(ALine2(1), ",")(0) & ".mdl")
+                            ' The .mdl path is the project folder plus the first comma field of the
+                            ' MDLNAME value. A missing file throws, and the file fails with no message.
                             MdlLine = Split(mFileContents, vbCrLf)
                             ' Only the first .mdl line defines the inputs. An empty file yields
                             ' one empty field and NumInputs 0, so the trigger check below always
@@ -779,6 +780,7 @@ Public Class Form1
         Dim cfgLine As String
         Dim ConfigWords() As String
 
+        If ValidationRunning Then Exit Sub
         ' A missing or empty project name stops the run before any connection is tried. This call
         ' also refreshes PrjFilePath from FullPrjFileName.
         If Not ReadPMprj(FullPrjFileName) Then
@@ -786,6 +788,7 @@ Public Class Form1
             Exit Sub
         End If
 
+        ValidationRunning = True
         TextBox2_Msg.Text = TextBox2_Msg.Text & vbCrLf & "Start Validation  " & Now.ToString & vbCrLf
         Try
             TextBox2_Msg.Text = TextBox2_Msg.Text & vbCrLf & "RTDB communication validating ... " & vbCrLf
@@ -828,6 +831,7 @@ Public Class Form1
                 TextBox2_Msg.Text = TextBox2_Msg.Text & vbCrLf & "Validation TERMINATED. " & Now.ToString & vbCrLf
                 TextBox2_Msg.SelectionStart = TextBox2_Msg.TextLength
                 TextBox2_Msg.ScrollToCaret()
+                ValidationRunning = False
                 Exit Sub
             End If
 
@@ -861,6 +865,7 @@ Public Class Form1
         ' NumTagHis and NumTagRT keep their last counts.
         ReDim TagHistory(1)
         ReDim TagRealTime(1)
+        ValidationRunning = False
 
     End Sub
 
