@@ -31,9 +31,10 @@ Partial Public Class Form1
                 Next
             Next
 
-            For j = 0 To ii
+            For j = ii To 0 Step -1
                 If TagIsUsed(j) Then
                     ' An empty column is closed up by moving every later column one place left.
+                    ' Going from the last column back, the columns still to check have not moved.
                     For i = (j + 1) To ii
                         For m = 1 To 11
                             CurSheet(m, i) = CurSheet(m, i + 1)

@@ -107,6 +107,11 @@ Public Class Form1Tests
             f.OpenToolStripMenuItem.PerformClick()
         End Using
         Assert.Equal("P2", f.DataGridView1("Col_Val", 0).Value)
+        ' Two empty columns close up, and the tag after them moves to column 3.
+        Pick(0, 0, 0)
+        f.ReoSheet.CurrentWorksheet(1, 5) = "U1\FAR.PV"
+        Invoke("ReoSheet_Enter")
+        Assert.Equal("U1\FAR.PV", f.ReoSheet.CurrentWorksheet(1, 3))
     End Sub
 
     <Fact>
