@@ -353,7 +353,7 @@ Partial Public Class MngrCCP
             'when input ellipe is within y-axis
             If Abs(r_orig) < 0.001 Then
                 newX = 0
-                newY = yV
+                newY = y_orig
                 If spinAxis = 2 Then
                     temp = newX
                     newX = newY
@@ -364,7 +364,7 @@ Partial Public Class MngrCCP
             'when input ellipe is within x-axis
             If Abs(s_orig) < 0.001 Then
                 newY = 0
-                newX = xV
+                newX = x_orig
                 If spinAxis = 2 Then
                     temp = newX
                     newX = newY

@@ -137,6 +137,11 @@ Public Class CCPTests
         Tag("NewUnit1\NewApp1_ALMIND.HH", 0)
         Run(c, "Timer1_Tick")
         Assert.Equal("Process STUP status: Started", c.Label9_STUPsts.Text)
+        ' With a zero z border the side view still places the point at its y reading: 5 of 10.
+        Units(0).MdlPara(0).BoxBorder = {10, 10, 0}
+        Tag("NewUnit1\NewApp1_PC2.PV", 5)
+        Run(c, "Timer1_Tick")
+        Assert.Equal(c.SideviewCenter(1) - MngrCCP.YRadius \ 2 - 22, c.picBoxHd3D.Top)
 
         c.ComboBox3_Input.SelectedIndex = 1
         Assert.Equal("7", c.DataGridView2_input.Item(1, 0).Value)
