@@ -106,8 +106,8 @@ L1:
                     k += 1
                     If MdlInput(MdlNo).OnlineDebugFlag = 1 Then
                         For i = 0 To MdlInput(MdlNo).NumOut - 1
-                            MdlInput(MdlNo).OprHiLmt(i) = CDbl(webDataArray(scanPoint, k + i))
-                            MdlInput(MdlNo).OprLoLmt(i) = CDbl(webDataArray(scanPoint, k + MdlInput(MdlNo).NumOut + i))
+                            MdlInput(MdlNo).OprHiLmt(MdlInput(MdlNo).OutMatchIn(i)) = CDbl(webDataArray(scanPoint, k + i))
+                            MdlInput(MdlNo).OprLoLmt(MdlInput(MdlNo).OutMatchIn(i)) = CDbl(webDataArray(scanPoint, k + MdlInput(MdlNo).NumOut + i))
                         Next
                         k += 2 * MdlInput(MdlNo).NumOut
                     End If

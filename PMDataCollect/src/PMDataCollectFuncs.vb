@@ -483,13 +483,12 @@ Module PMDataCollectFuncs
 
             For i = 0 To NumApp
                 msgStr &= "App no." & CStr(i + 1) & vbCrLf
-                ' Runs over NumInput, while tagOprHi and tagOprLo are sized from NumOut in
-                ' ReadCfg. An index past their end lands in the catch, and the function returns
-                ' False.
-                For j = 0 To MdlInput(i).NumInput - 1
+                ' tagOprHi and tagOprLo are per output, and each output takes the limits of the
+                ' input it names (OutMatchIn).
+                For j = 0 To MdlInput(i).NumOut - 1
                     nameStr &= "," & MdlInput(i).tagOprHi(j) & "," & MdlInput(i).tagOprLo(j)
-                    valueStr &= "," & MdlInput(i).OprHiLmt(j) & "," & MdlInput(i).OprLoLmt(j)
-                    msgStr &= "Hi & Lo tag/limits= " & MdlInput(i).tagOprHi(j) & "," & MdlInput(i).tagOprLo(j) & " / " & CStr(MdlInput(i).OprHiLmt(j)) & "," & CStr(MdlInput(i).OprLoLmt(j)) & vbCrLf
+                    valueStr &= "," & MdlInput(i).OprHiLmt(MdlInput(i).OutMatchIn(j)) & "," & MdlInput(i).OprLoLmt(MdlInput(i).OutMatchIn(j))
+                    msgStr &= "Hi & Lo tag/limits= " & MdlInput(i).tagOprHi(j) & "," & MdlInput(i).tagOprLo(j) & " / " & CStr(MdlInput(i).OprHiLmt(MdlInput(i).OutMatchIn(j))) & "," & CStr(MdlInput(i).OprLoLmt(MdlInput(i).OutMatchIn(j))) & vbCrLf
                 Next
             Next
 

@@ -23,6 +23,10 @@ Public Class Work
         Return MdlInput(0).ValueRaw(inNo, slot)
     End Function
 
+    Public Function OprHiLmt(ByVal inNo As Integer) As Double
+        Return MdlInput(0).OprHiLmt(inNo)
+    End Function
+
     Public Function Load(ByVal licenseIP As String, ByVal maxMdlNum As Integer) As String
         CustomerInfo.LicenseIP = licenseIP
         CustomerInfo.MaxMdlNum = maxMdlNum
